@@ -1,0 +1,106 @@
+Partial Class dlgNewNDF
+    Inherits System.Windows.Forms.Form
+
+    '窗体重写 dispose 以清理组件列表。
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Windows 窗体设计器所必需的
+    Private components As System.ComponentModel.IContainer
+
+    '注意: 以下过程是 Windows 窗体设计器所必需的
+    '可以使用 Windows 窗体设计器修改它。
+    '不要使用代码编辑器修改它。
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents cbxNoteType As System.Windows.Forms.ComboBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents cmdOK As System.Windows.Forms.Button
+    Friend WithEvents cmdCancel As System.Windows.Forms.Button
+    Friend WithEvents txtNoteName As System.Windows.Forms.TextBox
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.cbxNoteType = New System.Windows.Forms.ComboBox
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.txtNoteName = New System.Windows.Forms.TextBox
+        Me.cmdOK = New System.Windows.Forms.Button
+        Me.cmdCancel = New System.Windows.Forms.Button
+        Me.SuspendLayout()
+        '
+        'Label1
+        '
+        Me.Label1.Location = New System.Drawing.Point(8, 16)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(72, 16)
+        Me.Label1.TabIndex = 0
+        Me.Label1.Text = "单据类型："
+        '
+        'cbxNoteType
+        '
+        Me.cbxNoteType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cbxNoteType.Location = New System.Drawing.Point(72, 11)
+        Me.cbxNoteType.Name = "cbxNoteType"
+        Me.cbxNoteType.Size = New System.Drawing.Size(224, 20)
+        Me.cbxNoteType.TabIndex = 1
+        '
+        'Label2
+        '
+        Me.Label2.Location = New System.Drawing.Point(8, 47)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(72, 16)
+        Me.Label2.TabIndex = 2
+        Me.Label2.Text = "单据名称："
+        '
+        'txtNoteName
+        '
+        Me.txtNoteName.Location = New System.Drawing.Point(72, 41)
+        Me.txtNoteName.Name = "txtNoteName"
+        Me.txtNoteName.Size = New System.Drawing.Size(224, 21)
+        Me.txtNoteName.TabIndex = 3
+        '
+        'cmdOK
+        '
+        Me.cmdOK.Location = New System.Drawing.Point(160, 68)
+        Me.cmdOK.Name = "cmdOK"
+        Me.cmdOK.Size = New System.Drawing.Size(64, 24)
+        Me.cmdOK.TabIndex = 4
+        Me.cmdOK.Text = "确定"
+        '
+        'cmdCancel
+        '
+        Me.cmdCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.cmdCancel.Location = New System.Drawing.Point(232, 68)
+        Me.cmdCancel.Name = "cmdCancel"
+        Me.cmdCancel.Size = New System.Drawing.Size(64, 24)
+        Me.cmdCancel.TabIndex = 4
+        Me.cmdCancel.Text = "取消"
+        '
+        'dlgNewNDF
+        '
+        Me.AcceptButton = Me.cmdOK
+        Me.AutoScaleBaseSize = New System.Drawing.Size(6, 14)
+        Me.ClientSize = New System.Drawing.Size(306, 104)
+        Me.Controls.Add(Me.cmdOK)
+        Me.Controls.Add(Me.txtNoteName)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.cbxNoteType)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.cmdCancel)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "dlgNewNDF"
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "新建模板"
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+
+End Class
