@@ -1304,10 +1304,16 @@ namespace NOTELib
 	public enum KN_ACTION
 	{
 		KN_PrinterSetup = 1,
+		knActionSetupPrint = KN_PrinterSetup,
 		KN_PrintSelect,
 		KN_PrintDirect,
+		knActionPrint = KN_PrintDirect,
+		KN_PRINT = KN_PrintDirect,
 		KN_PrintPreview,
+		knActionPreview = KN_PrintPreview,
+		KN_PREVIEW = KN_PrintPreview,
 		KN_PageSetup,
+		knActionPageSetup = KN_PageSetup,
 		KN_PrintPreviewEmb,
 		KN_CloseEmbPrt,
 		/// <summary>
@@ -1315,11 +1321,17 @@ namespace NOTELib
 		/// 1000.
 		/// </summary>
 		KN_Cut = 1000,
+		knActionCut = KN_Cut,
 		KN_Copy,
+		knActionCopy = KN_Copy,
 		KN_Paste,
+		knActionPaste = KN_Paste,
 		KN_Clear,
+		knActionClear = KN_Clear,
 		KN_Undo,
-		KN_Redo
+		knActionUndo = KN_Undo,
+		KN_Redo,
+		knActionRedo = KN_Redo
 	}
 	/// <summary>
 	/// Numbered from 0, so KN_SELECT is also default(KN_DRAWMODE).
@@ -1327,9 +1339,13 @@ namespace NOTELib
 	public enum KN_DRAWMODE
 	{
 		KN_SELECT,
+		knDrawSelect = KN_SELECT,
 		KN_LINE,
+		knDrawLine = KN_LINE,
 		KN_RECT,
+		knDrawRect = KN_RECT,
 		KN_TEXT,
+		knDrawText = KN_TEXT,
 		KN_ACTIVE_IMAGE
 	}
 	/// <summary>
@@ -1363,9 +1379,13 @@ namespace NOTELib
 	public enum KN_ALIGN
 	{
 		KN_Left = 1,
+		knAlignLeft = KN_Left,
 		KN_Right,
+		knAlignRight = KN_Right,
 		KN_Top,
-		KN_Bottom
+		knAlignTop = KN_Top,
+		KN_Bottom,
+		knAlignBottom = KN_Bottom
 	}
 	/// <summary>
 	/// Starts at 1, so 0 names no member; KN_Both is 3.
@@ -1373,8 +1393,11 @@ namespace NOTELib
 	public enum KN_SAME
 	{
 		KN_Height = 1,
+		knSameHeight = KN_Height,
 		KN_Width,
-		KN_Both
+		knSameWidth = KN_Width,
+		KN_Both,
+		knSameBoth = KN_Both
 	}
 	/// <summary>
 	/// Numbered 0 to 2, so KN_SET_FOOTHEAD is also the type's default value.
@@ -1383,6 +1406,8 @@ namespace NOTELib
 	{
 		KN_SET_FOOTHEAD,
 		KN_SET_PROPERTY,
-		KN_SET_WHOLE
+		knSetupUnit = KN_SET_PROPERTY,
+		KN_SET_WHOLE,
+		knSetupPage = KN_SET_WHOLE
 	}
 }

@@ -10,7 +10,7 @@ namespace NOTELib
     /// "\0\0" ends the source-interface list, which is a null-separated string.
     /// </summary>
     [ComImport, ComSourceInterfaces("NOTELib._DNoteEvents\0\0"), Guid("ABE179A6-E382-11D2-942B-0000E87770A3"), ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FCanCreate | TypeLibTypeFlags.FLicensed | TypeLibTypeFlags.FControl)]
-    public class NoteClass : _DNote, Note, _DNoteEvents_Event
+    public partial class NoteClass : _DNote, Note, _DNoteEvents_Event
     {
         /// <summary>
         /// Every member is extern because a ComImport class may not carry managed bodies, and the

@@ -16,8 +16,8 @@ Module Common
     End Structure
     Public ConnSQL As ConnSQLInfo
     Public Crypt As Encrypto
-    Public InfoKeys As String = "INFO_KEY"
-    Public SIniKeys As String = "SINI_KEY"
+    Public InfoKeys As String = "RTHVBxza"
+    Public SIniKeys As String = "AsxcvZHu"
     Public FInfoPath As String = AppPath() & "UNInfo.config"
     Public FConnPath As String = AppPath() & "UNConn.config"
     Public FSIniPath As String = AppPath() & "UNSIni.config"

@@ -40,6 +40,8 @@ namespace LEDGER50Lib
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         [DispId(19)]
         void set_Switch(E_LDG_LdgFlag lIndex, bool p1);
+
+        int Rows { get; set; }
     }
 
 #pragma warning restore 1591

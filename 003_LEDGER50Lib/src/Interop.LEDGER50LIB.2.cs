@@ -17,7 +17,7 @@ namespace LEDGER50Lib
     [Guid("709F7AE6-E049-11D2-9362-00403332E72F")]
     [TypeLibType(TypeLibTypeFlags.FCanCreate | TypeLibTypeFlags.FLicensed | TypeLibTypeFlags.FControl)]
     [ClassInterface(ClassInterfaceType.None)]
-    public class Ledger50Class : _DLedger50, Ledger50, _DLedger50Events_Event
+    public partial class Ledger50Class : _DLedger50, Ledger50, _DLedger50Events_Event
     {
         /// <summary>
         /// The getter and setter of one indexed property share DispId 10, and changing either id

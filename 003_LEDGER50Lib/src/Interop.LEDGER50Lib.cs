@@ -40,8 +40,11 @@ namespace LEDGER50Lib
     public enum E_LDG_Align
     {
         E_LDG_AlignLeft = 0,
+        LDG_LEFT = 0, ldgAlignLeft = 0, Left = 0,
         E_LDG_AlignRight = 1,
-        E_LDG_AlignCenter = 2
+        LDG_RIGHT = 1, LDG_AlignRight = 1, LDG_ALIGN_RIGHT = 1, ldgAlignRight = 1, Right = 1, ALIGN_Right = 1,
+        E_LDG_AlignCenter = 2,
+        LDG_CENTER = 2, LDG_AlignCenter = 2, LDG_ALIGN_CENTER = 2, ldgAlignCenter = 2, ALIGN_Center = 2, MClip = 2
     }
 
     /// <summary>
@@ -87,7 +90,18 @@ namespace LEDGER50Lib
         E_LDG_LdgFlag_SimpleHead = 0x10,
         E_LDG_LdgFlag_SmoothDrag = 0x20,
         E_LDG_LdgFlag_VirtualMode = 1,
-        E_LDG_LdgFlag_WarnBound = 8
+        E_LDG_LdgFlag_WarnBound = 8,
+        // Each ledger window sets three switches right after PrefixHeight, under its own names;
+        // the names in each of the three places share one value.
+        LDG_FLAG_NO_PREFIX_COL = 0x8000, Flag_LDG_HEADER_DRAG = 0x8000, LDG_Flag_fullMergeVertical = 0x8000,
+        LDG_SIDE_HINTEXT = 0x8000, LDG_FLAG_FS_LINK_BACKSOLID = 0x8000, LDG_SHOWPREFIX = 0x8000,
+        ldgFlagPage = 0x8000, ldgHideTotalLine = 0x8000, LDG_MultiSeparatorCol = 0x8000,
+        LDG_FLAG_NO_AUTO_NEW_ROW = 0x10000, Flag_LDG_SELECTION_LOCK = 0x10000, LDG_Flag_AllowUserSetSize = 0x10000,
+        LDG_HEADER_VISIBLE = 0x10000, LDG_FLAG_FS_EXPLORER = 0x10000, LDG_HILITE = 0x10000,
+        ldgFlagVert = 0x10000, ldgHideDContent = 0x10000, LDG_GridCol = 0x10000,
+        LDG_FLAG_NO_GRID_LINES = 0x20000, Flag_LDG_GRID_ON_TOP = 0x20000, LDG_HIDE_FIXCOL_MBUTTON = 0x20000,
+        LDG_FLAG_FS_CELL_UNSEL = 0x20000, LDG_SHOWCURRENTCELL = 0x20000, ldgFlagHorz = 0x20000,
+        ldgHideMoreName = 0x20000, LDG_GridRow = 0x20000
     }
 
     /// <summary>

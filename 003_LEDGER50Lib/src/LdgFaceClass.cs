@@ -43,6 +43,8 @@ namespace LEDGER50Lib
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         [DispId(19)]
         public virtual extern void set_Switch(E_LDG_LdgFlag lIndex, bool p1);
+
+        public virtual extern int Rows { get; set; }
     }
 
 #pragma warning restore 1591

@@ -823,7 +823,7 @@ TheError:
                 Case "CurMonth"
                     szText = (CStr(Month(Now)))
                 Case "CurDay"
-                    szText = (CStr(Day(Now)))
+                    szText = (CStr(DateAndTime.Day(Now)))
                 Case "PageNo"
                     ''当前页/总页数
                     szText = CStr(Note.PrintInfo("NoteNoInRcd", VariantType.Null).ToString) & "/" & CStr(Note.PrintInfo("NotesInRcd", VariantType.Null))

@@ -715,7 +715,7 @@ Public Class NotePrint
                 Case "CurMonth"
                     szText = Month(Now)
                 Case "CurDay"
-                    szText = Day(Now)
+                    szText = DateAndTime.Day(Now)
                 Case "PageNo"
                     ' Shows the note's position within the current record, as "2/3".
                     szText = Note.PrintInfo("NoteNoInRcd").ToString & "/" & Note.PrintInfo("NotesInRcd")

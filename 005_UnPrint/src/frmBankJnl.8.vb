@@ -88,17 +88,17 @@ Partial Public Class frmBankJnl
                 ' 200 = 1100.
                 dtBal = cn_BegBal + cn_DeBal - cn_CrBal
                 dtFBal = cn_BegBalFor + cn_DeBalFor - cn_CrBalFor
-                If schkShowBeg Then
+                If CJnlFltTemp.schkShowBeg Then
                     nYear = nYear + 1
                     If Not ExecuteAccess("insert into cn_BankAccTemp values(" & nYear & "," & iStartPeriod & ",'" & cBegDate & "','',0,'" & SqlText(strCurr) & "',0,'   期 初 余 额','" & SqlText(mAcctid) & _
                         "','','',0," & cn_BegBal & "," & cn_BegBalFor & ",'','',0,0,0,0,'" & SqlText(AcctNameFYHMC) & "','" & SqlText(AcctNameFYHZH) & "'," & cn_BegDeBal & "," & cn_BegCrBal & "," & cn_BegDeBalFor & "," & cn_BegCrBalFor & ")", True) Then Exit Sub
                 End If
-                If schkShowSumBal Then
+                If CJnlFltTemp.schkShowSumBal Then
                     nYear = nYear + 1
                     If Not ExecuteAccess("insert into cn_BankAccTemp values(" & nYear & "," & iStartPeriod & ",'" & cJyDate & "','',0,'" & SqlText(strCurr) & "',0,'   本 期 合 计','" & SqlText(mAcctid) & _
                         "','','',0," & cn_DeBal & "," & cn_CrBal & ",'',''," & cn_DeBalFor & "," & cn_CrBalFor & "," & dtBal & "," & dtFBal & ",'" & SqlText(AcctNameFYHMC) & "','" & SqlText(AcctNameFYHZH) & "',0,0,0,0)", True) Then Exit Sub
                 End If
-                If schkShowYTDBal Then
+                If CJnlFltTemp.schkShowYTDBal Then
                     nYear = nYear + 1
                     If Not ExecuteAccess("insert into cn_BankAccTemp values(" & nYear & "," & iStartPeriod & ",'" & cJyDate & "','',0,'" & SqlText(strCurr) & "',0,'   本 年 累 计','" & SqlText(mAcctid) & _
                         "','','',0," & cn_YtdDeBal & "," & cn_YtdCrBal & ",'',''," & cn_YtdDeBalFor & "," & cn_YtdCrBalFor & "," & dtBal & "," & dtFBal & ",'" & SqlText(AcctNameFYHMC) & "','" & SqlText(AcctNameFYHZH) & "',0,0,0,0)", True) Then Exit Sub
@@ -116,7 +116,7 @@ Partial Public Class frmBankJnl
                 ' detail line.
                 Call GetCn_AcctBal(mFyear, mPeriod, mAcctid, strCurr)
 
-                If schkShowBeg Then
+                If CJnlFltTemp.schkShowBeg Then
                     If Not ExecuteAccess("insert into cn_BankAccTemp values(" & nYear & "," & mPeriod & ",'" & cBegDate & "','',0,'" & SqlText(strCurr) & "',0,'   期 初 余 额','" & SqlText(mAcctid) & _
                         "','','',0," & cn_BegBal & "," & cn_BegBalFor & ",'','',0,0,0,0,'" & SqlText(AcctNameFYHMC) & "','" & SqlText(AcctNameFYHZH) & "'," & cn_BegDeBal & "," & cn_BegCrBal & "," & cn_BegDeBalFor & "," & cn_BegCrBalFor & ")", True) Then Exit Sub
                 End If
@@ -186,7 +186,7 @@ Partial Public Class frmBankJnl
 
                                 ' Balances accumulate for every line, but detail rows are written
                                 ' only when sub-accounts are shown.
-                                If schkShowSub Then '带出下级科目
+                                If CJnlFltTemp.schkShowSub Then '带出下级科目
                                     If Not ExecuteAccess("insert into  cn_BankAccTemp values (" & nYear & "," & mPeriod & ",'" & LedgerDate & "','" & SqlText(VIsDBNulls(drs(r)("groupname"), 0)) & "'," & _
                                     VIsDBNulls(drs(r)("groupnumber"), 1) & "," & _
                                     "'" & SqlText(VIsDBNulls(drs(r)("CurrencyID"), 0)) & "'," & VIsDBNulls(drs(r)("ExchangeRate"), 1) & ",'" & SqlText(VIsDBNulls(drs(r)("Explanation"), 0)) & "','" & SqlText(mGstr) & _
@@ -201,7 +201,7 @@ Partial Public Class frmBankJnl
                                 EndDate = DateTime.DaysInMonth(mFyear, mPeriod)
                                 cJyDate = CStr(mFyear) & "-" & CStr(mPeriod) & "-" & EndDate
 
-                                If schkShowDBal Then
+                                If CJnlFltTemp.schkShowDBal Then
                                     ' The daily row takes its sums from cn_DeBalST and cn_CrBalST.
                                     ' A False result ends this period's line loop.
                                     If Not GLApp.getCn_DCDay(mGstr, strCurr, LedgerDate) Then Exit For
@@ -226,12 +226,12 @@ Partial Public Class frmBankJnl
                             ' and year-to-date rows show that period's sums. dtBal is not reset,
                             ' so the running balance continues.
                             GetCn_AcctBal(mFyear, mPeriod, mAcctid, strCurr)
-                            If schkShowSumBal Then
+                            If CJnlFltTemp.schkShowSumBal Then
                                 nYear = nYear + 1
                                 If Not ExecuteAccess("insert into cn_BankAccTemp values(" & nYear & "," & mPeriod & ",'" & cJyDate & "','',0,'" & SqlText(strCurr) & "',0,'   本 期 合 计','" & SqlText(mAcctid) & _
                                     "','','',0," & cn_DeBal & "," & cn_CrBal & ",'',''," & cn_DeBalFor & "," & cn_CrBalFor & "," & dtBal & "," & dtFBal & ",'" & SqlText(AcctNameFYHMC) & "','" & SqlText(AcctNameFYHZH) & "',0,0,0,0)", True) Then Exit Sub
                             End If
-                            If schkShowYTDBal Then
+                            If CJnlFltTemp.schkShowYTDBal Then
                                 nYear = nYear + 1
                                 If Not ExecuteAccess("insert into cn_BankAccTemp values(" & nYear & "," & mPeriod & ",'" & cJyDate & "','',0,'" & SqlText(strCurr) & "',0,'   本 年 累 计','" & SqlText(mAcctid) & _
                                     "','','',0," & cn_YtdDeBal & "," & cn_YtdCrBal & ",'',''," & cn_YtdDeBalFor & "," & cn_YtdCrBalFor & "," & dtBal & "," & dtFBal & ",'" & SqlText(AcctNameFYHMC) & "','" & SqlText(AcctNameFYHZH) & "',0,0,0,0)", True) Then Exit Sub
@@ -290,13 +290,5 @@ Partial Public Class frmBankJnl
         End Try
 
     End Sub
-
-    ''' <summary>
-    ''' Doubles single quotes so the value can sit inside a '...' SQL literal. For example, a'b
-    ''' becomes a''b.
-    ''' </summary>
-    Private Shared Function SqlText(ByVal value As Object) As String
-        Return Replace(CStr(value), "'", "''")
-    End Function
 
 End Class

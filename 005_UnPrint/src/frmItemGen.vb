@@ -778,7 +778,7 @@ Public Class frmItemGen
     End Sub
     '设置总帐数字的格式
     Private Sub ItemGenLdg_FormatValue(ByVal sender As System.Object, ByVal e As AxLEDGER50Lib._DLedger50Events_FormatValueEvent) Handles ItemGenLdg.FormatValue
-        e.strResult = Format(e.varValue, e.strFormat)
+        e.strResult = Strings.Format(e.varValue, e.strFormat)
     End Sub
     '重新生成总账
     Private Sub RefreshLedger()
@@ -814,8 +814,8 @@ Public Class frmItemGen
                 IGenNotePrint.MSG1 = strYearPeriod
                 mItemClsName = .cbItemClass.Text ' 项目类型名称
                 strSQL = "Select * from V_Balance"
-                strFilter = " where format(FStartDate,'YYYY-MM-dd')>='" & Format(CDate(BeginYear & "-" & BeginPeriod & "-01"), "yyyy-MM-dd") & "' and " & _
-                " format(FEndDate,'YYYY-MM-dd')<='" & Format(CDate(EndYear & "-" & EndPeriod & "-" & DateTime.DaysInMonth(CInt(EndYear), CInt(EndPeriod))), "yyyy-MM-dd") & "'"
+                strFilter = " where format(FStartDate,'YYYY-MM-dd')>='" & Strings.Format(CDate(BeginYear & "-" & BeginPeriod & "-01"), "yyyy-MM-dd") & "' and " & _
+                " format(FEndDate,'YYYY-MM-dd')<='" & Strings.Format(CDate(EndYear & "-" & EndPeriod & "-" & DateTime.DaysInMonth(CInt(EndYear), CInt(EndPeriod))), "yyyy-MM-dd") & "'"
                 strSQLClsID = GLApp.getStrItemClass(.cbItemClass.Text, "")
                 g_DataV.mClsID = strSQLClsID
                 If strSQLClsID <> idsDummy And strSQLClsID <> idsEmpty Then

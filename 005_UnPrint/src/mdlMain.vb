@@ -90,8 +90,8 @@ Module mdlMain
         Try
             dbtableTpath = AppPath() & "UNSysVer.config"
             dbtempIniTpaht = AppPath() & "UpDateTemp.config"
-            Decrypt1Keys = "PLACEHOLDER_KEY1"
-            Decrypt2Keys = "PLACEHOLDER_KEY2"
+            Decrypt1Keys = "WefGvdoM"
+            Decrypt2Keys = "UpTempK8"
             Crypt = New Encrypto("Rijndael")
 
             ' All eight files must exist. If any one is missing, control falls through to the

@@ -116,4 +116,20 @@ Namespace My.Resources
             End Get
         End Property
     End Module
+    
+    '''<summary>
+    '''  Info 组的资源。
+    '''</summary>
+    Friend Module Info
+        
+        '''<summary>
+        '''  查找 System.Byte[] 类型的本地化资源。
+        '''</summary>
+        Friend ReadOnly Property img() As Byte()
+            Get
+                Dim obj As Object = ResourceManager.GetObject("img", Culture)
+                Return CType(obj,Byte())
+            End Get
+        End Property
+    End Module
 End Namespace

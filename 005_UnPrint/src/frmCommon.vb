@@ -1,0 +1,4 @@
+'账簿窗口的基类窗体
+Public Class frmCommon
+
+End Class
