@@ -167,7 +167,7 @@ Public Class DesignForm
                     ' that cannot be resolved, skips the copy.
                     FileName = CheckNoteFilePath(dlgOpenFrm.FileName) '获取文件的物理路径
                     If FileName = String.Empty Then Exit Try
-                    File.Copy(FileName, dlg.FileName)
+                    File.Copy(FileName, dlg.FileName, True)
                 Catch err As Exception
                     WriteErrorLogs(err.ToString)
                     MsgShow(err, "22014", "引出模板文件失败。", "")
@@ -293,8 +293,6 @@ Public Class DesignForm
                 ' or printer setup mark the template as modified.
                 If IsPrtSettingChanged(OldPrinterSetting, .PrinterSetting) = True Then
                     .Dirty = True
-                Else
-                    .Dirty = False
                 End If
 
             End With
@@ -486,7 +484,7 @@ Public Class DesignForm
 
                 Call OpenNDFFile(filename, fileID, False) '打开模板文件
             Else
-                Tab.SelectedIndex = NoteInfo.TabIndex '定位到选项卡
+                Tab.SelectedTab = CType(NoteInfo.Note.Parent.Parent, TabPage) '定位到选项卡
                 Note = NoteInfo.Note
                 ' An open template with no unsaved edits is just brought to front. Otherwise
                 ' reloading from disk discards the edits, so the user is asked first.
@@ -1004,8 +1002,8 @@ TheError:
                 ' under the new path, and the tab Tag is moved to that path too.
                 NoteInfo = htNDFs(OldFileName)
                 NoteInfo.FileID = fileid
-                Tab.TabPages(NoteInfo.TabIndex).Text = note.NoteName
-                Tab.TabPages(NoteInfo.TabIndex).Tag = filename
+                Tab.SelectedTab.Text = note.NoteName
+                Tab.SelectedTab.Tag = filename
                 htNDFs.Add(filename, NoteInfo)
                 htNDFs.Remove(OldFileName)
                 htNoteStates.Remove(OldFileName)

@@ -465,8 +465,8 @@ Public Class FrmSQLG
                         End If
                     End If
             End Select
-            ' Tag 4 targets a file path, so no SQL test connection is made for it.
-            If g_SoftTag <> 4 AndAlso Not FCheckSQLConnIni() Then Exit Sub
+            ' Tag 4 targets a file path and Oracle ("_7") uses ConnOra, so neither gets a SQL test connection.
+            If g_SoftTag <> 4 AndAlso g_SoftNameID.Split("_"c)(1) <> CStr(7) AndAlso Not FCheckSQLConnIni() Then Exit Sub
             GetSQLSerDataBase()
         Catch ex As Exception
             WriteErrorLogs(ex.ToString)

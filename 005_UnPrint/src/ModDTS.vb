@@ -630,7 +630,7 @@ Partial Module ModDTS
             iCount = iCount + 1
             objProgress.setValue(iCount)
 
-            ExecuteAccess("ALTER TABLE cn_Account ADD CONSTRAINT PrimaryKey PRIMARY KEY(FID))", True)
+            ExecuteAccess("ALTER TABLE cn_Account ADD CONSTRAINT PrimaryKey PRIMARY KEY(FID)", True)
 
             ' Compacting comes last so the space freed by the deletes above is reclaimed.
             Call CompactDatabase()  '压缩临时数据库优化速度

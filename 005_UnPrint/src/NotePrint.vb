@@ -539,7 +539,7 @@ Public Class NotePrint
             Case MenuValue.PrintSet
                 CallFrmPrintSet()
             Case MenuValue.Design
-                DesignNDF(mFFileID, Nothing)
+                DesignNDF(mFFileID, Me)
         End Select
     End Sub
 #End Region

@@ -1,7 +1,7 @@
 Imports UnPrint.PubModel
 ''' <summary>
 ''' System panel of the main window: back up, open a backup of, or close the data source. frmMain
-''' enables the tiles while a data source is open.
+''' enables the backup and close tiles while a data source is open.
 ''' </summary>
 Public Class SystemConfig
     Public WithEvents BackupDS As New SetSystemConfig("备份当前数据源")

@@ -69,7 +69,6 @@ Partial Class frmEditJnl
         Me.btnSave.Size = New System.Drawing.Size(64, 24)
         Me.btnSave.TabIndex = 19
         Me.btnSave.Text = "保存(&S)"
-        Me.btnSave.Visible = False
         '
         'btnClose
         '

@@ -1,7 +1,7 @@
 Imports System.Data.OleDb
 Imports AxLEDGER50Lib
 ''' <summary>
-''' Read-only view of one journal entry. The caller sets the s* properties and edit flags before
+''' View and edit of one journal entry. The caller sets the s* properties and edit flags before
 ''' showing it; Load copies them into the controls.
 ''' </summary>
 Public Class frmEditJnl
@@ -42,8 +42,8 @@ Public Class frmEditJnl
     End Sub
 
     ''' <summary>
-    ''' The title is the caller's name with a view suffix. The lookup and detail buttons are always
-    ''' hidden here.
+    ''' The title is the caller's name with a view suffix. The lookup and detail buttons follow the
+    ''' caller's flags.
     ''' </summary>
     Private Sub frmEditJnl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = mFrmName & " - 查看"
@@ -65,8 +65,8 @@ Public Class frmEditJnl
         Me.txtSettleType.Text = mSettleType_
         Me.txtSettleNo.Text = mSettleNo_
         Me.txtExp.Enabled = meblExp_
-        Me.btnLookAcct.Visible = False
-        Me.btnDetail.Visible = False
+        Me.btnLookAcct.Enabled = meblAcct2_
+        Me.btnDetail.Enabled = meblDetail_
         Me.btnSave.Enabled = False
         ' Save is usable only when at least one edit flag was set by the caller.
         If meblExp_ = True Or meblAcct2_ = True Or meblDetail_ = True Then

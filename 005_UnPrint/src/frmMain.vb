@@ -189,6 +189,7 @@ hasNoMenu:
                 .Add("VSubLdg", "明细账(&D)")
                 .Add("LedgerFont", "表格字体(&F)")
                 .Add("ResetColWidth", "恢复预设列宽")
+                .Add("ToolBars", "隐藏工具栏(&T)")
             End With
             With MenuItems.Item("Look").MenuItems
                 .Add(MenuItems.Item("Filter"))
@@ -205,6 +206,7 @@ hasNoMenu:
                 .Add(MenuItems.Item("VSubLdg"))
                 .Add(MenuItems.Item("LedgerFont"))
                 .Add(MenuItems.Item("ResetColWidth"))
+                .Add(MenuItems.Item("ToolBars"))
             End With
             With MenuItems
                 .Add("Note", "操作(&O)")
@@ -466,7 +468,7 @@ hasNoMenu:
                         PubModel.MainUI.ImgBtnEnabled(False)
                         PubModel.MainUI.eFSystem.BackupDS.Enabled = False           '备份当前数据源(&B)...
                         PubModel.MainUI.eFSystem.CloseDS.Enabled = False            '关闭当前数据源(&C)
-                        PubModel.MainUI.eFSystem.OpenBakMdb.Enabled = False         '打开备份数据源(&O)...
+                        PubModel.MainUI.eFSystem.OpenBakMdb.Enabled = True          '打开备份数据源(&O)...
                     End If
                 Case MenuState.OpenDataSource
                     MenuItems.Item("Voucher").Visible = True
@@ -491,7 +493,7 @@ hasNoMenu:
                         PubModel.MainUI.ImgBtnEnabled(iMV)
                         PubModel.MainUI.eFSystem.BackupDS.Enabled = iMV             '备份当前数据源(&B)...
                         PubModel.MainUI.eFSystem.CloseDS.Enabled = iMV              '关闭当前数据源(&C)
-                        PubModel.MainUI.eFSystem.OpenBakMdb.Enabled = iMV           '打开备份数据源(&O)...
+                        PubModel.MainUI.eFSystem.OpenBakMdb.Enabled = True          '打开备份数据源(&O)...
                     End If
                     MenuItems.Item("Look").Visible = False
                     MenuItems.Item("Note").Visible = False

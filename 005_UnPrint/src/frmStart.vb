@@ -14,13 +14,15 @@ Public Class frmStart
         End Set
     End Property
     ''' <summary>
-    ''' Only True has an effect. The login panel stays hidden until startup reports it is ready.
+    ''' Only True has an effect. The login panel stays hidden until startup reports it is ready,
+    ''' and the user list is filled then, once the users have been read.
     ''' </summary>
     Public WriteOnly Property Readied() As Boolean
         Set(ByVal value As Boolean)
             If value Then
                 Me.labInfo.Visible = False
                 Me.pnlLogin.Visible = True
+                frmStart_Load(Me, EventArgs.Empty)
             End If
         End Set
     End Property

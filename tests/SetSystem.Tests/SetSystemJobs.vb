@@ -38,6 +38,7 @@ Public Class SetSystemJobs
         Assert.Equal({"GL24_1", "GL36_1"}, product.Nodes.Cast(Of TreeNode).Select(Function(n) n.Name).ToArray())
         Assert.Contains("（缺省方案）", f.comboScheme.Items.Cast(Of Object).Select(Function(o) CStr(o)))
 
+        product.Expand()
         f.tree.SelectedNode = product.Nodes("GL24_1")
         f.comboScheme.Text = "（缺省方案）"
         Dim opened As Form = Nothing

@@ -1,0 +1,126 @@
+Imports System.IO
+Imports System.Reflection
+Imports UnPrint
+
+' Issue 9: each data-source job through the program's own code, up to the host this machine lacks.
+Public Class DataSourceTests
+    Implements IDisposable
+
+    Private ReadOnly savedIni As String = IniPath
+
+    Public Sub New()
+        IniPath = Path.GetTempFileName()
+        File.Copy(savedIni, IniPath, True)
+        WriteIni("SelUserName", "admin")
+        ConnSQL = New ConnSQLInfo With {.StrServ = "127.0.0.1,1"}
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        File.Delete(IniPath)
+        IniPath = savedIni
+    End Sub
+
+    ' Job 1: the Access path dialog stores the folder under the key CallGetDataBaseFrm reads next.
+    <Fact> Public Sub FPathHandsOnTheLedgerFolder()
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "j9ledger")).FullName
+        File.WriteAllText(Path.Combine(folder, "ZT001.MDB"), "")
+        g_SoftNameID = "GL27_4" : g_SoftTag = 27 : g_SIniKeyName = "A9CWXTbzPath"
+        Using f As New FrmFPath
+            f.Show()
+            f.cbaccfile.Text = folder
+            f.btnEnter.PerformClick()
+            Assert.Equal(DialogResult.OK, f.DialogResult)
+        End Using
+        Assert.Equal(folder, ReadIni(g_SIniKeyName))
+    End Sub
+
+    ' Job 1: a SQL Server login typed in FrmSQLIni reaches SQL-DMO and ends in the program's message, the dialog still open.
+    <Fact> Public Sub SqlLoginEndsInProgramMessage()
+        g_SoftNameID = "GL24_1" : g_SoftTag = 24
+        Using f As New FrmSQLIni
+            f.Show()
+            f.Radsqlserver.Checked = True
+            f.cbserver.Text = "127.0.0.1,1" : f.txtuser.Text = "sa" : f.txtpassword.Text = "pw" : f.txtpassword.Modified = True
+            Dim seen As List(Of String) = Dialogs.Run(Sub() f.btnEnter.PerformClick())
+            Assert.Contains("06019", seen.Single())
+            Assert.Equal(DialogResult.None, f.DialogResult)
+            Assert.Equal("sa", ConnSQL.StrUser)
+        End Using
+    End Sub
+
+    ' Job 1 (G1): an Oracle source goes on to the conversion, not to a SQL Server test login.
+    <Fact> Public Sub OracleGetDataSkipsSqlServerCheck()
+        g_SoftNameID = "GL30_7" : g_SoftTag = 30 : gChangeZT.ChangeZTdb = "ORA1"
+        Using f As New FrmSQLG
+            Dim seen As List(Of String) = Dialogs.Run(Sub() GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dgData, {EventArgs.Empty}))
+            Assert.DoesNotContain(seen, Function(s) s.Contains("无法打开登录所请求的数据库"))
+            Assert.Contains(seen, Function(s) s.Contains("取数未完成。"))
+        End Using
+    End Sub
+
+    ' Job 2: the package the conversion builds from the configured queries: source connection, pump tasks, cashier steps.
+    <Fact> Public Sub ConversionBuildsPackageFromConfiguration()
+        GetType(frmMain).Assembly.GetType("UnPrint.mdlMain").GetMethod("CheckSysFiles", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+        Dim row As DataRow = dtSoftSql.Rows(0)
+        Dim sql As Object = New strGetDataSQL
+        For Each fi As FieldInfo In GetType(strGetDataSQL).GetFields()
+            fi.SetValue(sql, CStr(row(fi.Name)))
+        Next
+        g_GetDataSQL = CType(sql, strGetDataSQL)
+        ConnOra = New ConnOracleInfo With {.StrSvr = "oraHost", .StrPort = "1521", .StrDB = "ORCL"}
+        oPackage = New DTS.Package2Class
+        Assert.True(mCallCopyDataBase(DataBaseType.Oracle))
+        Assert.Equal(7, oPackage.Connections.Single().ID)
+        Assert.Contains("HOST=oraHost", oPackage.Connections(0).DataSource)
+        Assert.Equal(16, oPackage.Tasks.Count)
+        For Each t As DTS.Task In oPackage.Tasks
+            Dim pump As DTS.DataPumpTask = CType(t.CustomTask, DTS.DataPumpTask)
+            Assert.Equal(7, pump.SourceConnectionID)
+            Assert.Equal(CStr(row(pump.DestinationObjectName)), pump.SourceSQLStatement)
+        Next
+        Assert.Equal({"Ccn_Balance", "Ccn_Account", "Ccn_xj_yhrjz"}, oPackage.Steps.Select(Function(s) s.Name))
+    End Sub
+
+    ' Job 2: the conversion start copies the template and stops at the Jet host, so the caller reports it.
+    <Fact> Public Sub ConversionStopsAtJetHost()
+        g_SoftNameID = "GL24_1" : g_SoftTag = 24
+        File.Delete(dbDesFilePath)
+        Assert.False(GetDataBase())
+        Assert.True(File.Exists(dbDesFilePath))
+    End Sub
+
+    ' Job 3: FrmValPw hands on the backup password; stored as BackUpDataBase does, it opens as OpenBackUpData reads it.
+    <Fact> Public Sub BackupPasswordRoundTrip()
+        Using f As New FrmValPw
+            f.Show()
+            f.txtPassWord.Text = "p1" : f.txtPW.Text = "p1"
+            f.btnEnter.PerformClick()
+        End Using
+        Dim stored As String = New clsEncrypt(GLApp.PwEncryptKey).EncryptData(GLApp.BPw)
+        Using f As New FrmValPw
+            f.txtPassWord.Visible = False
+            f.Show()
+            f.txtOpenPw.Text = "p1"
+            f.btnEnter.PerformClick()
+        End Using
+        Assert.Equal(GLApp.OPw, New clsEncrypt(GLApp.PwEncryptKey).DecryptData(stored))
+    End Sub
+
+    ' Job 3 (G2): closing the source from the System panel leaves its open-a-backup tile usable.
+    <Fact> Public Sub PanelCloseKeepsOpenBackupTile()
+        Dim main As New frmMain
+        PubModel.gMainform = main
+        main.Show()
+        DataSourceOpened = True
+        Dim panel As SystemConfig = PubModel.MainUI.eFSystem
+        Dim clickTile As MethodInfo = GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim seen As List(Of String) = Dialogs.Run(Sub() clickTile.Invoke(panel.CloseDS.ptb, {EventArgs.Empty}),
+                                                  Sub(d) d.Controls.OfType(Of Button)().First(Function(b) b.DialogResult = DialogResult.Yes).PerformClick())
+        Assert.Single(seen)
+        Assert.False(DataSourceOpened)
+        Assert.False(panel.CloseDS.Enabled)
+        Assert.True(panel.OpenBakMdb.Enabled)
+        Dialogs.Run(Sub() main.Close())
+        PubModel.gMainform = Nothing
+    End Sub
+End Class

@@ -1,0 +1,35 @@
+' Dialogs.Run(action[, onDialog]) runs action on the test thread; each modal form or message box it opens is recorded as "title|labErrorNO|message text", handed to onDialog (if given, to fill or click) and then closed; returns the records.
+Imports System.Reflection
+
+Public Module Dialogs
+    Public Function Run(ByVal action As Action, Optional ByVal onDialog As Action(Of Form) = Nothing) As List(Of String)
+        Dim seen As New List(Of String)
+        Dim handled As New HashSet(Of Form)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                    If Not f.Modal OrElse handled.Contains(f) Then Continue For
+                    handled.Add(f)
+                    Dim found() As Control = f.Controls.Find("labErrorNO", True)
+                    Dim textField As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                    seen.Add(f.Text & "|" & If(found.Length > 0, found(0).Text, "") & "|" & If(textField Is Nothing, "", CStr(textField.GetValue(f))))
+                    Dim dialog As Form = f
+                    ' Out of Tick, so a dialog that onDialog opens is seen by a later Tick.
+                    f.BeginInvoke(New MethodInvoker(
+                        Sub()
+                            If onDialog IsNot Nothing Then onDialog(dialog)
+                            If Not dialog.IsDisposed AndAlso dialog.Visible Then dialog.Close()
+                        End Sub))
+                Next
+            End Sub
+        timer.Start()
+        Try
+            action()
+        Finally
+            timer.Stop()
+            timer.Dispose()
+        End Try
+        Return seen
+    End Function
+End Module
