@@ -38,4 +38,12 @@ Public Class UMenuItem
         End Set
     End Property
 
+    ' Mono shows copies of the main menu beside a maximized MDI child; a copy keeps the name and tag the click handler reads.
+    Public Overrides Function CloneMenu() As MenuItem
+        Dim item As New UMenuItem(mName)
+        item.CloneMenu(Me)
+        item.Tag = mTag
+        Return item
+    End Function
+
 End Class

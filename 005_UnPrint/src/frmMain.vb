@@ -1001,15 +1001,15 @@ hasNoMenu:
                 ClearIni("FKeyName in('SQLSrvName" & Replace(sUserName, "'", "''") & "','OraDBName" & Replace(sUserName, "'", "''") & "')")
                 iFRs = dtDBD.Select("FUserName='" & Replace(sUserName, "'", "''") & "'")
                 If iFRs Is Nothing Then Exit Sub
-                If iFRs.Length > 0 Then
-                    dtDBD.Rows.Remove(iFRs(0))
-                End If
+                For Each newRow In iFRs
+                    dtDBD.Rows.Remove(newRow)
+                Next
                 iFRs2 = dtDB.Select("UserName='" & Replace(sUserName, "'", "''") & "'")
                 If iFRs2 Is Nothing Then Exit Sub
-                If iFRs2.Length > 0 Then
-                    newRow = iFRs2(0)
+                For Each newRow In iFRs2
+                    ClearIni("FKeyName='SQLSrvName" & Replace(sUserName & newRow("SoftNameID").ToString, "'", "''") & "'")
                     dtDB.Rows.Remove(newRow)
-                End If
+                Next
             End If
             newRow = dtDB.NewRow
             newRow.BeginEdit()
@@ -1058,15 +1058,15 @@ hasNoMenu:
                 ClearIni("FKeyName in('SQLSrvNameInfo" & Replace(sUserName, "'", "''") & "','OraDBName" & Replace(sUserName, "'", "''") & "')")
                 iFRs = dtDBD.Select("FUserName='" & Replace(sUserName, "'", "''") & "'")
                 If iFRs Is Nothing Then Exit Sub
-                If iFRs.Length > 0 Then
-                    dtDBD.Rows.Remove(iFRs(0))
-                End If
+                For Each newRow In iFRs
+                    dtDBD.Rows.Remove(newRow)
+                Next
                 iFRs2 = dtDB.Select("UserName='" & Replace(sUserName, "'", "''") & "'")
                 If iFRs2 Is Nothing Then Exit Sub
-                If iFRs2.Length > 0 Then
-                    newRow = iFRs2(0)
+                For Each newRow In iFRs2
+                    ClearIni("FKeyName='SQLSrvNameInfo" & Replace(sUserName & newRow("SoftNameID").ToString, "'", "''") & "'")
                     dtDB.Rows.Remove(newRow)
-                End If
+                Next
             End If
             newRow = dtDB.NewRow
             newRow.BeginEdit()
@@ -1112,10 +1112,10 @@ hasNoMenu:
                 ClearIni("FKeyName in('SQLSrvNameInfo2" & Replace(sUserName, "'", "''") & "')")
                 iFRs2 = dtDB.Select("UserName='" & Replace(sUserName, "'", "''") & "'")
                 If iFRs2 Is Nothing Then Exit Sub
-                If iFRs2.Length > 0 Then
-                    newRow = iFRs2(0)
+                For Each newRow In iFRs2
+                    ClearIni("FKeyName='SQLSrvNameInfo2" & Replace(sUserName & newRow("SoftNameID").ToString, "'", "''") & "'")
                     dtDB.Rows.Remove(newRow)
-                End If
+                Next
             End If
             newRow = dtDB.NewRow
             newRow.BeginEdit()

@@ -44,6 +44,11 @@ Public Class frmStart
         End With
     End Sub
 
+    ' Mono's ShowDialog also disables a form shown before (the splash), so the login dialog enables itself.
+    Private Sub frmStart_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
+        If Me.Visible Then Me.Enabled = True
+    End Sub
+
     Private Sub frmStart_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         '按selusername参数置上用户名的默认值：
         Dim i As Integer

@@ -12,7 +12,13 @@ Public Class DataSourceTests
         IniPath = Path.GetTempFileName()
         File.Copy(savedIni, IniPath, True)
         WriteIni("SelUserName", "admin")
-        ConnSQL = New ConnSQLInfo With {.StrServ = "127.0.0.1,1"}
+        ConnSQL = New ConnSQLInfo
+        PubModel.gMainform = Nothing
+    End Sub
+
+    ' The start-up check that loads the configured editions and queries (mdlMain.CheckSysFiles).
+    Private Shared Sub LoadConfiguration()
+        GetType(frmMain).Assembly.GetType("UnPrint.mdlMain").GetMethod("CheckSysFiles", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -28,7 +34,7 @@ Public Class DataSourceTests
         Using f As New FrmFPath
             f.Show()
             f.cbaccfile.Text = folder
-            f.btnEnter.PerformClick()
+            Assert.Empty(Dialogs.Run(Sub() f.btnEnter.PerformClick()))
             Assert.Equal(DialogResult.OK, f.DialogResult)
         End Using
         Assert.Equal(folder, ReadIni(g_SIniKeyName))
@@ -40,7 +46,8 @@ Public Class DataSourceTests
         Using f As New FrmSQLIni
             f.Show()
             f.Radsqlserver.Checked = True
-            f.cbserver.Text = "127.0.0.1,1" : f.txtuser.Text = "sa" : f.txtpassword.Text = "pw" : f.txtpassword.Modified = True
+            ' "np:(local)" fails at once under Mono; a TCP address waits out SqlClient's 15 s timeout.
+            f.cbserver.Text = "np:(local)" : f.txtuser.Text = "sa" : f.txtpassword.Text = "pw" : f.txtpassword.Modified = True
             Dim seen As List(Of String) = Dialogs.Run(Sub() f.btnEnter.PerformClick())
             Assert.Contains("06019", seen.Single())
             Assert.Equal(DialogResult.None, f.DialogResult)
@@ -48,7 +55,7 @@ Public Class DataSourceTests
         End Using
     End Sub
 
-    ' Job 1 (G1): an Oracle source goes on to the conversion, not to a SQL Server test login.
+    ' Jobs 1-2 (G1): an Oracle source goes on to the conversion, not to a SQL Server test login; the conversion stops at Jet and ends in the program's message.
     <Fact> Public Sub OracleGetDataSkipsSqlServerCheck()
         g_SoftNameID = "GL30_7" : g_SoftTag = 30 : gChangeZT.ChangeZTdb = "ORA1"
         Using f As New FrmSQLG
@@ -60,9 +67,9 @@ Public Class DataSourceTests
 
     ' Job 2: the package the conversion builds from the configured queries: source connection, pump tasks, cashier steps.
     <Fact> Public Sub ConversionBuildsPackageFromConfiguration()
-        GetType(frmMain).Assembly.GetType("UnPrint.mdlMain").GetMethod("CheckSysFiles", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+        LoadConfiguration()
         Dim row As DataRow = dtSoftSql.Rows(0)
-        Dim sql As Object = New strGetDataSQL
+        Dim sql As ValueType = New strGetDataSQL
         For Each fi As FieldInfo In GetType(strGetDataSQL).GetFields()
             fi.SetValue(sql, CStr(row(fi.Name)))
         Next
@@ -81,33 +88,26 @@ Public Class DataSourceTests
         Assert.Equal({"Ccn_Balance", "Ccn_Account", "Ccn_xj_yhrjz"}, oPackage.Steps.Select(Function(s) s.Name))
     End Sub
 
-    ' Job 2: the conversion start copies the template and stops at the Jet host, so the caller reports it.
-    <Fact> Public Sub ConversionStopsAtJetHost()
-        g_SoftNameID = "GL24_1" : g_SoftTag = 24
-        File.Delete(dbDesFilePath)
-        Assert.False(GetDataBase())
-        Assert.True(File.Exists(dbDesFilePath))
-    End Sub
-
     ' Job 3: FrmValPw hands on the backup password; stored as BackUpDataBase does, it opens as OpenBackUpData reads it.
     <Fact> Public Sub BackupPasswordRoundTrip()
         Using f As New FrmValPw
             f.Show()
             f.txtPassWord.Text = "p1" : f.txtPW.Text = "p1"
-            f.btnEnter.PerformClick()
+            Assert.Empty(Dialogs.Run(Sub() f.btnEnter.PerformClick()))
         End Using
         Dim stored As String = New clsEncrypt(GLApp.PwEncryptKey).EncryptData(GLApp.BPw)
         Using f As New FrmValPw
             f.txtPassWord.Visible = False
             f.Show()
             f.txtOpenPw.Text = "p1"
-            f.btnEnter.PerformClick()
+            Assert.Empty(Dialogs.Run(Sub() f.btnEnter.PerformClick()))
         End Using
         Assert.Equal(GLApp.OPw, New clsEncrypt(GLApp.PwEncryptKey).DecryptData(stored))
     End Sub
 
     ' Job 3 (G2): closing the source from the System panel leaves its open-a-backup tile usable.
     <Fact> Public Sub PanelCloseKeepsOpenBackupTile()
+        LoadConfiguration()
         Dim main As New frmMain
         PubModel.gMainform = main
         main.Show()
@@ -115,12 +115,12 @@ Public Class DataSourceTests
         Dim panel As SystemConfig = PubModel.MainUI.eFSystem
         Dim clickTile As MethodInfo = GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance)
         Dim seen As List(Of String) = Dialogs.Run(Sub() clickTile.Invoke(panel.CloseDS.ptb, {EventArgs.Empty}),
-                                                  Sub(d) d.Controls.OfType(Of Button)().First(Function(b) b.DialogResult = DialogResult.Yes).PerformClick())
+                                                  Sub(d) d.DialogResult = DialogResult.Yes)
         Assert.Single(seen)
         Assert.False(DataSourceOpened)
         Assert.False(panel.CloseDS.Enabled)
         Assert.True(panel.OpenBakMdb.Enabled)
         Dialogs.Run(Sub() main.Close())
-        PubModel.gMainform = Nothing
+        PubModel.gMainform = Nothing : PubModel.MainUI = Nothing
     End Sub
 End Class

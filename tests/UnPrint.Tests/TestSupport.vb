@@ -1,4 +1,4 @@
-' Dialogs.Run(action[, onDialog]) runs action on the test thread; each modal form or message box it opens is recorded as "title|labErrorNO|message text", handed to onDialog (if given, to fill or click) and then closed; returns the records.
+' Dialogs.Run(action[, onDialog]) runs action on the test thread; each modal form or message box it opens is recorded as "title|labErrorNO|message text", handed to onDialog (if given: fill, click, or set DialogResult, e.g. Yes on a message box) and then closed; returns the records.
 Imports System.Reflection
 
 Public Module Dialogs
@@ -8,9 +8,9 @@ Public Module Dialogs
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick,
             Sub()
-                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                    If Not f.Modal OrElse handled.Contains(f) Then Continue For
-                    handled.Add(f)
+                ' Only the innermost open dialog, so an outer one is handled after the ones it opened have closed.
+                Dim f As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(o) o.Modal)
+                If f IsNot Nothing AndAlso handled.Add(f) Then
                     Dim found() As Control = f.Controls.Find("labErrorNO", True)
                     Dim textField As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                     seen.Add(f.Text & "|" & If(found.Length > 0, found(0).Text, "") & "|" & If(textField Is Nothing, "", CStr(textField.GetValue(f))))
@@ -18,10 +18,13 @@ Public Module Dialogs
                     ' Out of Tick, so a dialog that onDialog opens is seen by a later Tick.
                     f.BeginInvoke(New MethodInvoker(
                         Sub()
-                            If onDialog IsNot Nothing Then onDialog(dialog)
-                            If Not dialog.IsDisposed AndAlso dialog.Visible Then dialog.Close()
+                            Try
+                                If onDialog IsNot Nothing Then onDialog(dialog)
+                            Finally
+                                If Not dialog.IsDisposed AndAlso dialog.Visible Then dialog.Close()
+                            End Try
                         End Sub))
-                Next
+                End If
             End Sub
         timer.Start()
         Try
