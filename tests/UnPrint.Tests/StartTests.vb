@@ -58,14 +58,17 @@ Public Class StartTests
         End Using
     End Sub
 
-    ' Jobs 1 and 7: mdlMain.Main refuses a wrong password, logs Admin in, shows the menus built from the configuration, and
+    ' Jobs 1 and 7: mdlMain.Main shows the login buttons (hover changes Cancel's picture), refuses a wrong password, logs Admin in, shows the menus built from the configuration, and
     ' ends on System > Exit as the menu shows it (under Mono a copy beside the maximized main panel).
     <Fact> Public Sub MainLogsInAndExits()
-        Dim loginEnabled As Boolean, dataSources As New List(Of String)
+        Dim loginEnabled, buttonsShown As Boolean, dataSources As New List(Of String)
         Dim seen As List(Of String) = Dialogs.Run(AddressOf mdlMain.Main,
             Sub(d)
                 If TypeOf d Is frmStart Then
                     loginEnabled = d.Enabled
+                    Dim start As frmStart = DirectCast(d, frmStart), cancel As Image = start.btnCancel.Image
+                    GetType(Control).GetMethod("OnMouseMove", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(start.btnCancel, {New MouseEventArgs(MouseButtons.None, 0, 1, 1, 0)})
+                    buttonsShown = start.btnOK.Image IsNot Nothing AndAlso cancel IsNot Nothing AndAlso start.btnCancel.Image IsNot cancel
                     If Not Login(DirectCast(d, frmStart), "Admin", "wrong") Then Login(DirectCast(d, frmStart), "Admin", "admin")
                 ElseIf TypeOf d Is frmMain Then
                     Dim main As frmMain = DirectCast(d, frmMain)
@@ -79,6 +82,7 @@ Public Class StartTests
                 End If
             End Sub)
         Assert.True(loginEnabled)
+        Assert.True(buttonsShown)
         Assert.Contains(seen, Function(s) s.Contains("密码错误"))
         Assert.Contains("示例财务软件/示例总账【SQL Server】", dataSources)
         Assert.Equal(dtSoftVer.Rows.Count, dataSources.Count)
