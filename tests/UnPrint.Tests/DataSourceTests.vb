@@ -16,11 +16,6 @@ Public Class DataSourceTests
         PubModel.gMainform = Nothing
     End Sub
 
-    ' The start-up check that loads the configured editions and queries (mdlMain.CheckSysFiles).
-    Private Shared Sub LoadConfiguration()
-        GetType(frmMain).Assembly.GetType("UnPrint.mdlMain").GetMethod("CheckSysFiles", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
-    End Sub
-
     Public Sub Dispose() Implements IDisposable.Dispose
         File.Delete(IniPath)
         IniPath = savedIni
@@ -59,7 +54,7 @@ Public Class DataSourceTests
     <Fact> Public Sub OracleGetDataSkipsSqlServerCheck()
         g_SoftNameID = "GL30_7" : g_SoftTag = 30 : gChangeZT.ChangeZTdb = "ORA1"
         Using f As New FrmSQLG
-            Dim seen As List(Of String) = Dialogs.Run(Sub() GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dgData, {EventArgs.Empty}))
+            Dim seen As List(Of String) = Dialogs.Run(Sub() Raise(f.dgData, "OnDoubleClick", EventArgs.Empty))
             Assert.DoesNotContain(seen, Function(s) s.Contains("无法打开登录所请求的数据库"))
             Assert.Contains(seen, Function(s) s.Contains("取数未完成。"))
         End Using
@@ -67,7 +62,7 @@ Public Class DataSourceTests
 
     ' Job 2: the package the conversion builds from the configured queries: source connection, pump tasks, cashier steps.
     <Fact> Public Sub ConversionBuildsPackageFromConfiguration()
-        LoadConfiguration()
+        CheckSysFiles()
         Dim row As DataRow = dtSoftSql.Rows(0)
         Dim sql As ValueType = New strGetDataSQL
         For Each fi As FieldInfo In GetType(strGetDataSQL).GetFields()
@@ -107,14 +102,13 @@ Public Class DataSourceTests
 
     ' Job 3 (G2): closing the source from the System panel leaves its open-a-backup tile usable.
     <Fact> Public Sub PanelCloseKeepsOpenBackupTile()
-        LoadConfiguration()
+        CheckSysFiles()
         Dim main As New frmMain
         PubModel.gMainform = main
         main.Show()
         DataSourceOpened = True
         Dim panel As SystemConfig = PubModel.MainUI.eFSystem
-        Dim clickTile As MethodInfo = GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Dim seen As List(Of String) = Dialogs.Run(Sub() clickTile.Invoke(panel.CloseDS.ptb, {EventArgs.Empty}),
+        Dim seen As List(Of String) = Dialogs.Run(Sub() Raise(panel.CloseDS.ptb, "OnClick", EventArgs.Empty),
                                                   Sub(d) d.DialogResult = DialogResult.Yes)
         Assert.Single(seen)
         Assert.False(DataSourceOpened)

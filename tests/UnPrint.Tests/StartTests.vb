@@ -31,22 +31,18 @@ Public Class StartTests
     ' What a restart reads: the start-up check (mdlMain.CheckSysFiles) on a fresh user set.
     Private Shared Sub Restart()
         rsUs = New DataSet
-        GetType(frmMain).Assembly.GetType("UnPrint.mdlMain").GetMethod("CheckSysFiles", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
-    End Sub
-
-    Private Shared Sub Click(ByVal c As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+        CheckSysFiles()
     End Sub
 
     Private Shared Sub Press(ByVal f As frmUsers, ByVal tag As String)
         Dim button As ToolBarButton = f.ToolBar1.Buttons.Cast(Of ToolBarButton)().First(Function(b) CStr(b.Tag) = tag)
-        GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.ToolBar1, {New ToolBarButtonClickEventArgs(button)})
+        Raise(f.ToolBar1, "OnButtonClick", New ToolBarButtonClickEventArgs(button))
     End Sub
 
     Private Shared Function Login(ByVal f As frmStart, ByVal user As String, ByVal password As String) As Boolean
         f.cmbUser.SelectedItem = user
         f.txtPassword.Text = password
-        Click(f.btnOK)
+        Raise(f.btnOK, "OnClick", EventArgs.Empty)
         Return f.DialogResult = DialogResult.OK
     End Function
 
@@ -67,7 +63,7 @@ Public Class StartTests
                 If TypeOf d Is frmStart Then
                     loginEnabled = d.Enabled
                     Dim start As frmStart = DirectCast(d, frmStart), cancel As Image = start.btnCancel.Image
-                    GetType(Control).GetMethod("OnMouseMove", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(start.btnCancel, {New MouseEventArgs(MouseButtons.None, 0, 1, 1, 0)})
+                    Raise(start.btnCancel, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 1, 1, 0))
                     buttonsShown = start.btnOK.Image IsNot Nothing AndAlso cancel IsNot Nothing AndAlso start.btnCancel.Image IsNot cancel
                     If Not Login(DirectCast(d, frmStart), "Admin", "wrong") Then Login(DirectCast(d, frmStart), "Admin", "admin")
                 ElseIf TypeOf d Is frmMain Then
@@ -191,8 +187,8 @@ Public Class StartTests
             Next
             Dim tiles As List(Of SetSystemConfig) = panels("OnLineApp").Controls.OfType(Of SetSystemConfig)().ToList()
             Assert.Equal("系统计算器", tiles(0).ConfigName.Text)
-            Assert.Empty(Dialogs.Run(Sub() Click(tiles(0).ConfigName)))
-            Dim seen As List(Of String) = Dialogs.Run(Sub() tiles.Skip(1).ToList().ForEach(Sub(t) Click(t.ConfigName)))
+            Assert.Empty(Dialogs.Run(Sub() Raise(tiles(0).ConfigName, "OnClick", EventArgs.Empty)))
+            Dim seen As List(Of String) = Dialogs.Run(Sub() tiles.Skip(1).ToList().ForEach(Sub(t) Raise(t.ConfigName, "OnClick", EventArgs.Empty)))
             Assert.Equal(6, seen.Count)
             Assert.All(seen, Sub(s) Assert.Contains("44003", s))
             Dialogs.Run(Sub() main.Close(), Sub(d) d.DialogResult = DialogResult.Yes)

@@ -36,3 +36,16 @@ Public Module Dialogs
         Return seen
     End Function
 End Module
+
+' What the tests reach of the program by reflection: mdlMain's start-up check, and the protected On... methods that a user's action calls.
+Public Module Program
+    ''' <summary>mdlMain.CheckSysFiles: the start-up check that loads the users, the configured editions and queries.</summary>
+    Public Sub CheckSysFiles()
+        GetType(frmMain).Assembly.GetType("UnPrint.mdlMain").GetMethod("CheckSysFiles", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+    End Sub
+
+    ''' <summary>Raises a control's event through its protected On... method (OnClick, OnMouseMove, ...), as the user's action does.</summary>
+    Public Sub Raise(ByVal c As Control, ByVal onEvent As String, ByVal e As EventArgs)
+        c.GetType().GetMethod(onEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+End Module
