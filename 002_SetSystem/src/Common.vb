@@ -79,8 +79,7 @@ Module Common
                 File.WriteAllText(FileInfo, Str)
             End If
         Catch ex As Exception
-            WriteErrorLogs(ex.ToString)
-            WriteErrorLogs(ex.ToString)
+            System.Diagnostics.Debug.WriteLine(ex.ToString)
         End Try
     End Sub
     ''' <summary>
@@ -95,7 +94,7 @@ Module Common
             ds.ReadXml(IniPath, XmlReadMode.ReadSchema)
             If ds Is Nothing = False Then
                 Dim dt As DataTable = ds.Tables("Ini")
-                Dim drs() As DataRow = dt.Select("FKeyName='" & KeyName & "'")
+                Dim drs() As DataRow = dt.Select("FKeyName='" & Replace(KeyName, "'", "''") & "'")
                 If drs.Length > 0 Then
                     DefaultValue = drs(0)("FKeyValue")
                 End If
@@ -114,6 +113,7 @@ Module Common
     ''' </summary>
     ''' <returns>bool</returns>
     Public Function ReadSqlServerConnXML() As Boolean
+        Dim bDecrypted As Boolean = False
         Try
             If Not File.Exists(FInfoPath) Then
                 Exit Function
@@ -121,6 +121,7 @@ Module Common
             Crypt = New Encrypto("Rijndael")
             Crypt.SourceFileName = FInfoPath
             Crypt.DecryptFile(InfoKeys)
+            bDecrypted = True
             Dim ds As New DataSet
             ds.ReadXml(FInfoPath, XmlReadMode.ReadSchema)
             Dim dt As DataTable = ds.Tables("SQLServerIni")
@@ -131,7 +132,7 @@ Module Common
             If UserName = "" Then
                 UserName = "Admin"
             End If
-            Dim drs() As DataRow = dt.Select("UserName='" & UserName & "' And SoftNameID='" & g_VerID & "'")
+            Dim drs() As DataRow = dt.Select("UserName='" & UserName.Replace("'", "''") & "' And SoftNameID='" & g_VerID & "'")
             If drs Is Nothing Then
                 Exit Function
             End If
@@ -141,6 +142,7 @@ Module Common
                 ConnSQL.StrPassword = ""
                 ConnSQL.WinOrSqlSer = False
                 Crypt.EncryptFile(InfoKeys)
+                bDecrypted = False
                 Return False
             End If
             For i As Integer = 0 To drs.Length - 1
@@ -150,6 +152,7 @@ Module Common
                 ConnSQL.WinOrSqlSer = drs(i)("Tusted")
             Next
             Crypt.EncryptFile(InfoKeys)
+            bDecrypted = False
             If ds Is Nothing = False Then
                 ds = Nothing
             End If
@@ -158,6 +161,8 @@ Module Common
             WriteErrorLogs(ex.ToString)
             MsgShow(ex, "06013", "获取连接配置文件信息错误。")
             Return False
+        Finally
+            If bDecrypted Then Crypt.EncryptFile(InfoKeys)
         End Try
     End Function
     Public Function Encrypt(ByVal pToEncrypt As String, ByVal sKey As String) As String
@@ -240,6 +245,7 @@ Module Common
     ''' Write SqlServerConn XML
     ''' </summary>
     Public Sub WriteSqlServerConnXML()
+        Dim bDecrypted As Boolean = False
         Try
             If Not File.Exists(FInfoPath) Then
                 Exit Sub
@@ -248,6 +254,7 @@ Module Common
             Crypt = New Encrypto("Rijndael")
             Crypt.SourceFileName = FInfoPath
             Crypt.DecryptFile(InfoKeys)
+            bDecrypted = True
             ds.ReadXml(FInfoPath, XmlReadMode.ReadSchema)
             Dim dt As DataTable = ds.Tables("SQLServerIni")
             If dt Is Nothing Then
@@ -257,7 +264,7 @@ Module Common
             If UserName = "" Then
                 UserName = "Admin"
             End If
-            Dim drs() As DataRow = dt.Select("UserName='" & UserName & "' And SoftNameID='" & g_VerID & "'")
+            Dim drs() As DataRow = dt.Select("UserName='" & UserName.Replace("'", "''") & "' And SoftNameID='" & g_VerID & "'")
             If drs Is Nothing Then
                 Exit Sub
             End If
@@ -279,6 +286,7 @@ Module Common
             ds.AcceptChanges()
             ds.WriteXml(FInfoPath, XmlWriteMode.WriteSchema)
             Crypt.EncryptFile(InfoKeys)
+            bDecrypted = False
             WriteIni("SQLSrvName" & UserName & g_VerID, ConnSQL.StrServ)
 
             WriteIni("SetServerConnect", g_VerID & "|" & g_SoftNameID & "|" & g_SoftName & "|" & g_SchemeName, True)
@@ -289,6 +297,8 @@ Module Common
         Catch ex As Exception
             WriteErrorLogs(ex.ToString)
             MsgShow(ex, "06014", "写入连接配置文件信息错误。")
+        Finally
+            If bDecrypted Then Crypt.EncryptFile(InfoKeys)
         End Try
     End Sub
     ''' <summary>
@@ -306,9 +316,9 @@ Module Common
             ds.ReadXml(IniPath, XmlReadMode.ReadSchema)
             If ds Is Nothing = False Then
                 Dim dt As DataTable = ds.Tables("Ini")
-                Dim CodTmp As String = "FKeyName='" & KeyName & "'"
+                Dim CodTmp As String = "FKeyName='" & Replace(KeyName, "'", "''") & "'"
                 If _fbool Then
-                    CodTmp = "FKeyName='" & KeyName & "' And FKeyValue='" & KeyValue & "'"
+                    CodTmp = "FKeyName='" & Replace(KeyName, "'", "''") & "' And FKeyValue='" & Replace(KeyValue, "'", "''") & "'"
                 End If
                 Dim drs() As DataRow = dt.Select(CodTmp)
                 Dim drTmp As DataRow
@@ -342,9 +352,9 @@ Module Common
             ds.ReadXml(IniPath, XmlReadMode.ReadSchema)
             If ds Is Nothing = False Then
                 Dim dt As DataTable = ds.Tables("Ini")
-                Dim CodTmp As String = "FKeyName='" & KeyName & "'"
+                Dim CodTmp As String = "FKeyName='" & Replace(KeyName, "'", "''") & "'"
                 If _fbool Then
-                    CodTmp = "FKeyName='" & KeyName & "' And FKeyValue='" & KeyValue & "'"
+                    CodTmp = "FKeyName='" & Replace(KeyName, "'", "''") & "' And FKeyValue='" & Replace(KeyValue, "'", "''") & "'"
                 End If
                 Dim drs() As DataRow = dt.Select(CodTmp)
                 Dim drTmp As DataRow
@@ -374,6 +384,7 @@ Module Common
     ''' </summary>
     ''' <returns>Boolean</returns>
     Public Function ReadSIniInfo() As Boolean
+        Dim bDecrypted As Boolean = False
         Try
             If Not File.Exists(FSIniPath) Then
                 Exit Function
@@ -381,6 +392,7 @@ Module Common
             Crypt = New Encrypto("Rijndael")
             Crypt.SourceFileName = FSIniPath
             Crypt.DecryptFile(SIniKeys)
+            bDecrypted = True
             Dim ds As New DataSet
             ds.ReadXml(FSIniPath, XmlReadMode.ReadSchema)
             Dim dt As DataTable = ds.Tables("SQLConfig")
@@ -391,7 +403,7 @@ Module Common
             If UserName = "" Then
                 UserName = "Admin"
             End If
-            Dim drs() As DataRow = dt.Select("UserName='" & UserName & "' And SoftNameID='" & g_VerID & "'")
+            Dim drs() As DataRow = dt.Select("UserName='" & UserName.Replace("'", "''") & "' And SoftNameID='" & g_VerID & "'")
             If drs Is Nothing Then
                 Exit Function
             End If
@@ -402,6 +414,7 @@ Module Common
                 ConnSQL.StrPassword = ""
                 ConnSQL.WinOrSqlSer = True
                 Crypt.EncryptFile(SIniKeys)
+                bDecrypted = False
                 Return False
             End If
             For i As Integer = 0 To drs.Length - 1
@@ -412,6 +425,7 @@ Module Common
                 ConnSQL.WinOrSqlSer = True
             Next
             Crypt.EncryptFile(SIniKeys)
+            bDecrypted = False
             If ds Is Nothing = False Then
                 ds = Nothing
             End If
@@ -420,12 +434,15 @@ Module Common
             WriteErrorLogs(ex.ToString)
             MsgShow(ex, "06013", "获取连接配置文件信息错误。")
             Return False
+        Finally
+            If bDecrypted Then Crypt.EncryptFile(SIniKeys)
         End Try
     End Function
     ''' <summary>
     ''' WriteSIniInfo
     ''' </summary>
     Public Sub WriteSIniInfo()
+        Dim bDecrypted As Boolean = False
         Try
             If Not File.Exists(FSIniPath) Then
                 Exit Sub
@@ -434,6 +451,7 @@ Module Common
             Crypt = New Encrypto("Rijndael")
             Crypt.SourceFileName = FSIniPath
             Crypt.DecryptFile(SIniKeys)
+            bDecrypted = True
             ds.ReadXml(FSIniPath, XmlReadMode.ReadSchema)
             Dim dt As DataTable = ds.Tables("SQLConfig")
             If dt Is Nothing Then
@@ -443,7 +461,7 @@ Module Common
             If UserName = "" Then
                 UserName = "Admin"
             End If
-            Dim drs() As DataRow = dt.Select("UserName='" & UserName & "' And SoftNameID='" & g_VerID & "'")
+            Dim drs() As DataRow = dt.Select("UserName='" & UserName.Replace("'", "''") & "' And SoftNameID='" & g_VerID & "'")
             If drs Is Nothing Then
                 Exit Sub
             End If
@@ -465,6 +483,7 @@ Module Common
             ds.AcceptChanges()
             ds.WriteXml(FSIniPath, XmlWriteMode.WriteSchema)
             Crypt.EncryptFile(SIniKeys)
+            bDecrypted = False
             WriteIni("SQLSrvNameInfo2" & UserName & g_VerID, ConnSQL.StrServ)
             WriteIni("SetServerConnect", g_VerID & "|" & g_SoftNameID & "|" & g_SoftName & "|" & g_SchemeName, True)
             If Not ds Is Nothing Then
@@ -473,6 +492,8 @@ Module Common
         Catch ex As Exception
             WriteErrorLogs(ex.ToString)
             MsgShow(ex, "06014", "写入连接配置文件信息错误。")
+        Finally
+            If bDecrypted Then Crypt.EncryptFile(SIniKeys)
         End Try
     End Sub
 
