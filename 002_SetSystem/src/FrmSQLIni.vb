@@ -76,13 +76,14 @@ Partial Public Class FrmSQLIni
             Common.ConnSQL.StrServ = cbserver.Text
             Common.ConnSQL.StrUser = txtuser.Text
             Common.ConnSQL.StrPassword = ""
-            ' Modified is set only by user typing. If the user did not type, the box still holds
-            ' the encrypted text set in Load.
+            ' Modified is set by user typing or once the box has been decrypted below. Otherwise
+            ' the box still holds the encrypted text set in Load.
             If txtpassword.Modified Then
                 Common.ConnSQL.StrPassword = txtpassword.Text
             Else
                 ' The box now shows the password itself, masked by PasswordChar.
                 txtpassword.Text = Common.Decrypt(txtpassword.Text, PwdKeys)
+                txtpassword.Modified = True
                 Common.ConnSQL.StrPassword = txtpassword.Text
             End If
             If Radsqlserver.Checked Then
@@ -115,6 +116,7 @@ Partial Public Class FrmSQLIni
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Catch ex As Exception
             Common.WriteErrorLogs(ex.ToString)
+            Me.Cursor = Cursors.Default
             Common.MsgShow(ex, "07002", "连接SQL Server服务器失败！", "")
         End Try
     End Sub

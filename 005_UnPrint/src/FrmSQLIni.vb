@@ -79,8 +79,8 @@ Partial Public Class FrmSQLIni
             ConnSQL.StrServ = cbserver.Text
             ConnSQL.StrUser = txtuser.Text
             ConnSQL.StrPassword = ""
-            ' Modified means a new password was typed; otherwise the box still holds the encrypted
-            ' text from Load and must be decrypted first.
+            ' Modified means a new password was typed or the box was already decrypted; otherwise
+            ' the box still holds the encrypted text from Load and must be decrypted first.
             If txtpassword.Modified = True Then
                 ConnSQL.StrPassword = txtpassword.Text
             Else
