@@ -8,6 +8,7 @@ Public Class frmSelectVer
     Dim dtSoftVer As DataTable
 
     Private Sub frmSelectVer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim bDecrypted As Boolean = False
         Try
             Try
                 ' When another instance is found, Environment.Exit ends the process here and the
@@ -30,11 +31,13 @@ Public Class frmSelectVer
             ' The file is decrypted in place because ReadXml reads from the same path; it is
             ' encrypted again right after, so it stays encrypted on disk between runs.
             Crypt.DecryptFile(VerKeys)
+            bDecrypted = True
             Dim ds As New DataSet
             ds.ReadXml(SoftVerPath, XmlReadMode.ReadSchema)
             dtSoftInfo = ds.Tables("Softxl")
             dtSoftVer = ds.Tables("SoftVer")
             Crypt.EncryptFile(VerKeys)
+            bDecrypted = False
             LoadInfo()
             FillScheme()
             ' Moving from no selection to index 0 raises SelectedIndexChanged, which loads the
@@ -42,6 +45,8 @@ Public Class frmSelectVer
             comboScheme.SelectedIndex = 0
         Catch oExp As Exception
             WriteErrorLogs(oExp.ToString)
+        Finally
+            If bDecrypted Then Crypt.EncryptFile(VerKeys)
         End Try
     End Sub
     ''' <summary>
@@ -201,7 +206,7 @@ Public Class frmSelectVer
 
     Private Sub btnSaveScheme_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveScheme.Click
         Dim strSchemeNameOld As String = Microsoft.VisualBasic.Trim(comboScheme.Text)
-        Dim fFrom As FrmSaveQueryScheme
+        Dim fFrom As FrmSaveQueryScheme = Nothing
 
         Try
             fFrom = New FrmSaveQueryScheme
@@ -228,6 +233,8 @@ Public Class frmSelectVer
         Catch oExp As Exception
             WriteErrorLogs(oExp.ToString)
             MsgShow(oExp, "12007", "另存为方案错误。", "")
+        Finally
+            If fFrom IsNot Nothing Then fFrom.Dispose()
         End Try
     End Sub
 
@@ -250,7 +257,8 @@ Public Class frmSelectVer
                 comboScheme.SelectedIndex = 0
             End If
         Catch ex As Exception
-
+            WriteErrorLogs(ex.ToString)
+            MessageBox.Show(ex.Message, msgTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
 
@@ -281,6 +289,7 @@ Public Class frmSelectVer
                     ' The value is "VerID|SoftNameID|SoftName|SchemeName"; for example,
                     ' "a_1|5|Std|Mine" is matched against the scheme "Mine".
                     Dim ss() As String = strText.Split("|"c)
+                    If ss.Length < 4 Then Continue For
                     If ss(3) = comboScheme.Text.Trim Then
                         g_VerID = ss(0)
                         g_SoftNameID = ss(1)
@@ -291,7 +300,7 @@ Public Class frmSelectVer
                         ' Index 0 is excluded by the "> 0" test, so the default scheme goes to the
                         ' Else branch, which also selects 0.
                         If (comboScheme.FindStringExact(g_SchemeName) > 0) Then
-                            comboScheme.SelectedIndex = comboScheme.FindString(g_SchemeName)
+                            comboScheme.SelectedIndex = comboScheme.FindStringExact(g_SchemeName)
                         Else
                             comboScheme.SelectedIndex = 0
                         End If
@@ -300,7 +309,8 @@ Public Class frmSelectVer
                 Next
             End If
         Catch ex As Exception
-
+            WriteErrorLogs(ex.ToString)
+            MessageBox.Show(ex.Message, msgTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
 
