@@ -40,8 +40,8 @@ Friend Class Encrypto
 
     Public Sub EncryptFile(ByVal mEnKeys As String)
         Try
-            Dim mStreamIn As New FileStream(strSourceFile, FileMode.Open, FileAccess.Read)
-            Dim mStreamOut As New FileStream("temp.dat", FileMode.Create, FileAccess.Write)
+            Using mStreamIn As New FileStream(strSourceFile, FileMode.Open, FileAccess.Read)
+            Using mStreamOut As New FileStream("temp.dat", FileMode.Create, FileAccess.Write)
             Dim mEncrypto As New DESCryptoServiceProvider
             mEncrypto.Key = ASCIIEncoding.ASCII.GetBytes(mEnKeys)
             mEncrypto.IV = ASCIIEncoding.ASCII.GetBytes(mEnKeys)
@@ -55,6 +55,8 @@ Friend Class Encrypto
             mCSW.Close()
             mStreamIn.Close()
             mStreamOut.Close()
+            End Using
+            End Using
 
             SwapFiles(False)
         Catch ex As Exception
@@ -71,28 +73,29 @@ Friend Class Encrypto
             Dim mDecrypto As New DESCryptoServiceProvider
             mDecrypto.Key = ASCIIEncoding.ASCII.GetBytes(mDeKeys)
             mDecrypto.IV = ASCIIEncoding.ASCII.GetBytes(mDeKeys)
-            Dim mStreamIn As New FileStream(strSourceFile, FileMode.Open, FileAccess.Read)
+            Using mStreamIn As New FileStream(strSourceFile, FileMode.Open, FileAccess.Read)
             Dim mDencrypt As ICryptoTransform = mDecrypto.CreateDecryptor()
             Dim mCSW As New CryptoStream(mStreamIn, mDencrypt, CryptoStreamMode.Read)
-            Dim mWriter As New StreamWriter("temp.dat")
+            Dim mWriter As New FileStream("temp.dat", FileMode.Create, FileAccess.Write)
 
             Try
 
-                Dim mReader As New StreamReader(mCSW)
-                mWriter.Write(mReader.ReadToEnd)
+                mCSW.CopyTo(mWriter)
                 mWriter.Flush()
 
             Catch ex As System.Security.Cryptography.CryptographicException
-                Throw New System.Security.Cryptography.CryptographicException
+                Throw New System.Security.Cryptography.CryptographicException(ex.Message, ex)
             Finally
                 mWriter.Close()
                 mStreamIn.Close()
             End Try
+            End Using
 
             SwapFiles(True)
         Catch ex As Exception
             WriteErrorLogs(ex.ToString())
             MsgShow(ex, "05002", "解密失败！", "")
+            Throw
         End Try
 
     End Sub
