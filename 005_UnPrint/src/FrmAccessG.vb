@@ -144,6 +144,7 @@ Public Class FrmAccessG
                         ' same query as an unprotected Access file.
                         If objDs Is Nothing Then
                             objDs = GetSelectRecord(DataBaseType.Access, strSql)
+                            If objDs Is Nothing Then Continue For
                         End If
                         Dim objTable As DataTable
                         objTable = objDs.Tables(0)
@@ -171,8 +172,7 @@ Public Class FrmAccessG
 
                         ' The table name is the TZ prefix from get_tbName plus "_ZTSDXX". Row 0
                         ' fills the year column and row 1 fills the company column. If only one
-                        ' row comes back, Rows(1) throws and the outer Catch ends the whole
-                        ' listing.
+                        ' row comes back, the company column is left empty.
                         objDs = GetSelectRecord(DataBaseType.Access, "SELECT TOP 2 XXZ FROM " & get_tbName(SysAccPath) & "_ZTSDXX WHERE XXDM in('DWMC','DQKJN')")
                         If objDs Is Nothing Then
                             Exit For
@@ -180,7 +180,11 @@ Public Class FrmAccessG
 
                         If objDs.Tables(0).Rows.Count > 0 Then
                             ListViewItem.SubItems.Add(VIsDBNulls(objDs.Tables(0).Rows(0).Item("XXZ"), 0))
-                            ListViewItem.SubItems.Add(VIsDBNulls(objDs.Tables(0).Rows(1).Item("XXZ"), 0))
+                            If objDs.Tables(0).Rows.Count > 1 Then
+                                ListViewItem.SubItems.Add(VIsDBNulls(objDs.Tables(0).Rows(1).Item("XXZ"), 0))
+                            Else
+                                ListViewItem.SubItems.Add("")
+                            End If
 
                             ListView.Items.Add(ListViewItem)
                         End If
@@ -207,7 +211,7 @@ Public Class FrmAccessG
         Try
             get_tbName = String.Empty
             mDb = getDAOConnDB(mFilePath)
-            If mDb Is Nothing Then get_tbName = False : Exit Function
+            If mDb Is Nothing Then get_tbName = String.Empty : Exit Function
 
             ' MSysObjects Type=1 with Flags=0 selects ordinary local tables. Sorting descending
             ' picks the last TZ* name.
@@ -228,6 +232,7 @@ Public Class FrmAccessG
             Return get_tbName
         Catch ex As Exception
             WriteErrorLogs(ex.ToString)
+            If Not mDb Is Nothing Then mDb.Close()
             Return ""
         End Try
     End Function
@@ -355,6 +360,8 @@ Public Class FrmAccessG
             Me.Close()
         Catch ex As Exception
             WriteErrorLogs(ex.ToString)
+            ToolBar.Enabled = True
+            Me.Cursor = Cursors.Default
             MsgShow(ex, "09007", "取数失败！", "")
         End Try
     End Sub
@@ -369,7 +376,7 @@ Public Class FrmAccessG
                 MessageBox.Show(gMainform, "取数未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
-            If UpdateTempDatabase() = False Then Exit Sub
+            If UpdateTempDatabase() = False Then CheckGetAccessDataBase = False : Exit Sub
             DataSourceOpened = True
             CheckGetAccessDataBase = True
         Catch ex As Exception
