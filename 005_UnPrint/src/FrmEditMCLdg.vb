@@ -117,14 +117,14 @@ Public Class FrmEditMCLdg
                 tbbLast.Enabled = False
             End If
 
-        ElseIf mActiveRec = MclCount Then
+        ElseIf mActiveRec = MclCount - 1 Then
             tbbFirst.Enabled = True
             tbbPre.Enabled = True
             tbbNext.Enabled = False
             tbbLast.Enabled = False
         End If
         ' ActiveRec2 keeps the last shown index for the next comparison. Reloading the same index
-        ' changes nothing.
+        ' changes nothing except on the first or last record.
         ActiveRec2 = mActiveRec
     End Sub
 
@@ -442,7 +442,7 @@ Public Class FrmEditMCLdg
                         MclCount = btnFrm.dtMclFlt.Rows.Count
                         Call LoadMclData(ActiveRec)
                     Catch Ex As Exception
-                        WriteErrorLogs(Ex.ToString)
+                        Throw
                     End Try
                 Case "Delete"
                     If MclCount = 0 Then Call InitializeActFrm() : Exit Sub
@@ -454,6 +454,7 @@ Public Class FrmEditMCLdg
                     ExecuteAccess("Delete from MultiColumnLedger Where LedgerID=" & mLedgerID, True)
                     Call btnFrm.LstldgLoading()
                     MclCount = btnFrm.dtMclFlt.Rows.Count
+                    ActiveRec = 0
                     Call LoadMclData(0)
             End Select
         Catch Ex As Exception
