@@ -50,6 +50,8 @@ Public Class FrmFindVch
 
     Dim ChkLoadScheme As Boolean = True
 
+    Dim blInsertFailed As Boolean = False
+
     Public Sub New()
         MyBase.New()
 
@@ -397,10 +399,12 @@ Public Class FrmFindVch
             ' adding duplicate rows.
             strSql = "DELETE FROM GLQueryScheme WHERE FID=" & Cm_FID & " AND FSchemeType='" & GLApp.MakeSQLString(Cm_strSchemeType) & "' AND FSchemeName='" & GLApp.MakeSQLString(strSchemeName) & "'"
             If Not ModDTSCall.ExecuteAccess(strSql, True) Then
+                SaveScheme = ""
                 Exit Function
             End If
 
             blVisible = True
+            blInsertFailed = False
             Dim iIndex As Integer
 
             ' Rows per scheme are 5 connectors plus 6 rows of field, comparison and value: 5 + 18
@@ -476,6 +480,11 @@ Public Class FrmFindVch
                 InsertSchemeToDB(strSchemeName, blFilterOrSorter, strObjectName, lObjectIndex, strObjectType, strValueType, strValue, blVisible, blEnabled)
             Next iIndex
 
+            If blInsertFailed Then
+                ModDTSCall.ExecuteAccess(strSql, True)
+                SaveScheme = ""
+                Exit Function
+            End If
 
             SaveScheme = strSchemeName
         Catch ex As Exception
@@ -488,13 +497,14 @@ Public Class FrmFindVch
 
     ''' <summary>
     ''' Writes one control's state as one row. Booleans are concatenated as True or False, and a
-    ''' failed insert is not reported to the caller.
+    ''' failed insert sets blInsertFailed for the caller.
     ''' </summary>
     Private Sub InsertSchemeToDB(ByVal strSchemeName As String, Optional ByVal blFilterOrSorter As Boolean = True, Optional ByVal strObjectName As String = "", Optional ByVal lObjectIndex As Long = 0, Optional ByVal strObjectType As String = "TextBox", Optional ByVal strValueType As String = "Text", Optional ByVal strValue As String = "", Optional ByVal blVisible As Boolean = True, Optional ByVal blEnabled As Boolean = True)
         Dim strSql As String
         strSql = "Insert Into GLQueryScheme (FID,FSchemeType,FSchemeName,FFilterOrSorter,FObjectName,FObjectIndex,FObjectType,FValueType,FValue,FVisible,FEnabled) " & _
                     "Values(" & Cm_FID & ",'" & GLApp.MakeSQLString(Cm_strSchemeType) & "','" & GLApp.MakeSQLString(strSchemeName) & "'," & blFilterOrSorter & ",'" & GLApp.MakeSQLString(strObjectName) & "'," & lObjectIndex & ",'" & GLApp.MakeSQLString(strObjectType) & "','" & GLApp.MakeSQLString(strValueType) & "','" & GLApp.MakeSQLString(strValue) & "'," & blVisible & "," & blEnabled & ")"
         If Not ModDTSCall.ExecuteAccess(strSql, True) Then
+            blInsertFailed = True
             Exit Sub
         End If
     End Sub
