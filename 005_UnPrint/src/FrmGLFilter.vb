@@ -192,6 +192,8 @@ Public Class FrmGLFilter
         ' Raising Year2 here raises its ValueChanged handler, which also checks the period order.
         If Decimal.ToInt32(NumUpDoYear1.Value) > Decimal.ToInt32(NumUpDoYear2.Value) Then
             NumUpDoYear2.Value = NumUpDoYear1.Value
+        Else
+            NumUpDoPeriod1_ValueChanged(sender, e)
         End If
     End Sub
 
@@ -204,9 +206,10 @@ Public Class FrmGLFilter
         ' which sorts below 200512.
         If mStartPeriod.Length < 2 Then mStartPeriod = "0" & mStartPeriod
         If mEndPeriod.Length < 2 Then mEndPeriod = "0" & mEndPeriod
-        ' Years are put in order first. Only when Year2 is not below Year1 are the joined
-        ' year-period values compared, and then the start period is pulled down to the end period.
+        ' Years are put in order first. Whenever the start year-period would come after the end,
+        ' the start period is pulled down to the end period.
         If Decimal.ToInt32(NumUpDoYear2.Value) < Decimal.ToInt32(NumUpDoYear1.Value) Then
+            If NumUpDoPeriod2.Value < NumUpDoPeriod1.Value Then NumUpDoPeriod1.Value = NumUpDoPeriod2.Value
             NumUpDoYear1.Value = NumUpDoYear2.Value
         ElseIf Decimal.ToInt32(CType(NumUpDoYear2.Value & mEndPeriod, Decimal)) < Decimal.ToInt32(CType(NumUpDoYear1.Value & mStartPeriod, Decimal)) Then
             NumUpDoPeriod1.Value = NumUpDoPeriod2.Value
