@@ -118,9 +118,9 @@ Public Class FrmGetAcctdbs
             Me.ProgressBar.Visible = True
             PubModel.SetMsgString("正在提取,请稍候...")
             DTSProgressInfo.InitProgressInfo(Me.ProgressBar)
-            ' GetDTSAccess runs on the worker thread and sets ListView.Enabled, which would
-            ' otherwise raise a cross-thread exception under the debugger.
-            Control.CheckForIllegalCrossThreadCalls = False
+            ' The list is disabled here on the UI thread; GetDTSAccess runs on the worker thread
+            ' and shows its messages on the UI thread through Invoke.
+            Me.ListView.Enabled = False
             Dim td1 As New System.Threading.Thread(AddressOf GetDTSAccess)
             td1.Start()
             ' The UI thread polls instead of blocking so the form keeps repainting; the loop ends
@@ -278,7 +278,6 @@ Public Class FrmGetAcctdbs
 
     Private Sub GetDTSAccess()
         Try
-            ListView.Enabled = False
             ' Slot n is copied into AcctPeriod(n+1) and SystemAcc(n+1); the third file (_mdbpath2)
             ' goes to AcctPeriod3 and SystemAcc3. The first file is required, the others are
             ' optional.
@@ -286,132 +285,132 @@ Public Class FrmGetAcctdbs
                 ' The first failing file stops the run; tables already filled by earlier files are
                 ' not rolled back here.
                 DataSourceOpened = False
-                MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                ShowExtractFailed()
                 Exit Sub
             End If
             If ModDTS._gdbPath._mdbpath1 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath1, "AcctPeriod2", "SystemAcc2") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
             If ModDTS._gdbPath._mdbpath2 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath2, "AcctPeriod3", "SystemAcc3") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
             If ModDTS._gdbPath._mdbpath3 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath3, "AcctPeriod4", "SystemAcc4") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
             If ModDTS._gdbPath._mdbpath4 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath4, "AcctPeriod5", "SystemAcc5") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
             If ModDTS._gdbPath._mdbpath5 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath5, "AcctPeriod6", "SystemAcc6") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
             If ModDTS._gdbPath._mdbpath6 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath6, "AcctPeriod7", "SystemAcc7") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
             If ModDTS._gdbPath._mdbpath7 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath7, "AcctPeriod8", "SystemAcc8") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
             If ModDTS._gdbPath._mdbpath8 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath8, "AcctPeriod9", "SystemAcc9") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
             If ModDTS._gdbPath._mdbpath9 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath9, "AcctPeriod10", "SystemAcc10") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
             If ModDTS._gdbPath._mdbpath10 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath10, "AcctPeriod11", "SystemAcc11") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
             If ModDTS._gdbPath._mdbpath11 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath11, "AcctPeriod12", "SystemAcc12") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
             If ModDTS._gdbPath._mdbpath12 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath12, "AcctPeriod13", "SystemAcc13") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
             If ModDTS._gdbPath._mdbpath13 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath13, "AcctPeriod14", "SystemAcc14") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
             If ModDTS._gdbPath._mdbpath14 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath14, "AcctPeriod15", "SystemAcc15") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
             If ModDTS._gdbPath._mdbpath15 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath15, "AcctPeriod16", "SystemAcc16") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
             If ModDTS._gdbPath._mdbpath16 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath16, "AcctPeriod17", "SystemAcc17") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
             If ModDTS._gdbPath._mdbpath17 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath17, "AcctPeriod18", "SystemAcc18") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
             If ModDTS._gdbPath._mdbpath18 <> "" Then
                 If mgetAcctPeriod(ModDTS._gdbPath._mdbpath18, "AcctPeriod19", "SystemAcc19") = False Then
                     DataSourceOpened = False
-                    MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ShowExtractFailed()
                     Exit Sub
                 End If
             End If
@@ -419,13 +418,25 @@ Public Class FrmGetAcctdbs
             '***取刷新账簿链接源所在库的余额
             If GetMdbBalance() = False Then
                 DataSourceOpened = False
-                MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                ShowExtractFailed()
                 Exit Sub
             End If
         Catch vbe As System.Exception
             WriteErrorLogs(vbe.ToString)
-            MsgShow(vbe, "09008", "提取数据失败！", "")
+            Me.Invoke(New Action(Of System.Exception)(AddressOf ShowExtractError), vbe)
         End Try
+    End Sub
+
+    Private Sub ShowExtractFailed()
+        If Me.InvokeRequired Then
+            Me.Invoke(New MethodInvoker(AddressOf ShowExtractFailed))
+            Return
+        End If
+        MessageBox.Show(gMainform, "提取数据未完成。", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+    End Sub
+
+    Private Sub ShowExtractError(ByVal vbe As System.Exception)
+        MsgShow(vbe, "09008", "提取数据失败！", "")
     End Sub
 
     ''' <summary>
@@ -499,6 +510,10 @@ Public Class FrmGetAcctdbs
         Catch vbe As System.Exception
             WriteErrorLogs(vbe.ToString)
             Return False
+        Finally
+            If _olecnn Is Nothing = False Then
+                _olecnn.Close()
+            End If
         End Try
 
     End Function
