@@ -91,8 +91,8 @@ Public Class FrmOpenDB
         ' box and keeps the dialog open.
         If Not FindAccFile("*.UPD") Then Exit Sub
         ' Drop one trailing backslash so the saved path does not end with a separator, e.g.
-        ' "D:\bak\" is saved as "D:\bak".
-        If Microsoft.VisualBasic.Right(Trim(cbaccfile.Text), 1) = "\" Then
+        ' "D:\bak\" is saved as "D:\bak". A drive root such as "D:\" keeps its backslash.
+        If Microsoft.VisualBasic.Right(Trim(cbaccfile.Text), 1) = "\" AndAlso Microsoft.VisualBasic.Right(Trim(cbaccfile.Text), 2) <> ":\" Then
             cbaccfile.Text = Microsoft.VisualBasic.Left(Trim(cbaccfile.Text), Len(Trim(cbaccfile.Text)) - 1)
         End If
         If Not WriteIni(_keyName, cbaccfile.Text, "") Then Exit Sub
