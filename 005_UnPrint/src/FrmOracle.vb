@@ -63,8 +63,7 @@ Public Class FrmOracle
             If txtPw.Modified Then
                 ConnOra.StrPw = txtPw.Text
             Else
-                txtPw.Text = Decrypt(txtPw.Text, PwdKeys)
-                ConnOra.StrPw = txtPw.Text
+                ConnOra.StrPw = Decrypt(txtPw.Text, PwdKeys)
             End If
             ' On failure, ConnOra keeps the typed values but nothing is written.
             If Not CheckedOraAcctDB() Then
