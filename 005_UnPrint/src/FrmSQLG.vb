@@ -283,7 +283,7 @@ Public Class FrmSQLG
                 End If
             Else
                 Dim mSqlstr As String = String.Empty
-                Dim tmpSqlCon As New SqlConnection(GetConnectionString(DataBaseType.SQL))
+                Using tmpSqlCon As New SqlConnection(GetConnectionString(DataBaseType.SQL))
                 If dtDBTemp Is Nothing Then Exit Sub
                 ' The configured query is found in two steps: SoftID gives AccInfoID, and
                 ' AccInfoID gives the colon-separated script in sSQL. An AccInfoID of 0 means none
@@ -294,7 +294,7 @@ Public Class FrmSQLG
                 Dim AccInfoID As Integer = CInt(FArr(0)("AccInfoID"))
                 If AccInfoID = 0 Then Exit Sub
                 Dim FArr2() As DataRow = dtAcctInfo.Select("AccInfoID='" & AccInfoID & "'")
-                If FArr2 Is Nothing Then Exit Sub
+                If FArr2 Is Nothing OrElse FArr2.Length = 0 Then Exit Sub
                 Dim stmpSql As String = CStr(FArr2(0)("sSQL"))
                 If stmpSql = "" Then Exit Sub
                 ' In the script, "lt;" and "gt;" stand for < and >. When there is more than one
@@ -317,14 +317,15 @@ Public Class FrmSQLG
                 Next
                 Dim mSoftID As String = g_SoftNameID.Split("_"c)(1)
                 If mSoftID = CStr(7) Then
-                    Dim OraConn As New OracleConnection(GetConnectionString(DataBaseType.Oracle))
+                    Using OraConn As New OracleConnection(GetConnectionString(DataBaseType.Oracle))
 
                     OraConn.Open()
-                    Dim OraImp As New System.Data.OracleClient.OracleDataAdapter(sSQLArr(0), OraConn)
+                    Dim OraImp As New System.Data.OracleClient.OracleDataAdapter(mSqlstr.Split(":"c)(0), OraConn)
                     OraImp.Fill(oDs, msrcTable)
                     If OraConn.State <> Data.ConnectionState.Closed Then
                         OraConn.Close()
                     End If
+                    End Using
                 Else
                     tmpSqlCon.Open()
                     ' A multi-piece script needs at least four pieces. Piece 0 runs once. Piece 1
@@ -372,6 +373,7 @@ Public Class FrmSQLG
                         tmpSqlCon.Close()
                     End If
                 End If
+                End Using
             End If
             ' The grid stays disabled until rows arrive. getChangeZT treats a disabled grid as no
             ' selection, so an empty result leaves nothing to copy.
@@ -592,7 +594,7 @@ Public Class FrmSQLG
             End Select
             SaveAsSysParam()
             If Not UpdateTempDatabase() Then
-                Exit Sub
+                GoTo EndSub
             End If
             DataSourceOpened = True
             CheckGetSqlDataBase = True
@@ -624,6 +626,7 @@ EndSub:
             Control.CheckForIllegalCrossThreadCalls = False
             DTSProgressInfo.InitProgressInfo(Me.ProgressBar)
             Dim tCBTarget As New System.Threading.Thread(AddressOf DTSGetTempDataBase)
+            tCBTarget.SetApartmentState(Threading.ApartmentState.STA)
             tCBTarget.Start()
             '线程执行中...
             While tCBTarget.ThreadState <> Threading.ThreadState.Stopped
