@@ -85,6 +85,7 @@ Partial Public Class FrmSQLIni
                 ConnSQL.StrPassword = txtpassword.Text
             Else
                 txtpassword.Text = ModSysAcc.Decrypt(txtpassword.Text, PwdKeys)
+                txtpassword.Modified = True
                 ConnSQL.StrPassword = txtpassword.Text
             End If
 
@@ -116,6 +117,7 @@ Partial Public Class FrmSQLIni
             Me.DialogResult = DialogResult.OK
         Catch ex As Exception
             WriteErrorLogs(ex.ToString)
+            Cursor = Cursors.Default
             MsgShow(ex, "07002", "连接SQL Server服务器失败！", "")
         End Try
     End Sub
@@ -175,6 +177,7 @@ Partial Public Class FrmSQLIni
             Me.Cursor = Cursors.Default
         Catch objException As Exception
             WriteErrorLogs(objException.ToString)
+            Me.Cursor = Cursors.Default
             MsgShow(objException, "06006", "无法找到SQL服务器名称。", "")
         End Try
     End Sub
