@@ -7,8 +7,8 @@ Public Class FrmSelScheme
             ' appear.
             comboScheme.Items.Clear()
             Dim m_da As New DataSet()
-            ' A read failure or missing "Ini" table falls to the empty Catch, leaving the list
-            ' empty.
+            ' A read failure or missing "Ini" table falls to the Catch, which reports it and
+            ' leaves the list empty.
             m_da.ReadXml(IniPath, XmlReadMode.ReadSchema)
             If Not m_da Is Nothing Then
                 Dim tb As DataTable = m_da.Tables("Ini")
@@ -25,7 +25,7 @@ Public Class FrmSelScheme
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -42,7 +42,7 @@ Public Class FrmSelScheme
             Call WriteIni("SetSvrSQLConnIni", Trim(comboScheme.Text), "")
             Me.DialogResult = DialogResult.OK
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
