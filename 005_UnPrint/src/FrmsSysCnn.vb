@@ -112,8 +112,14 @@ Public Class FrmsSysCnn
         Dim TestStr As String = ""
         Try
             ' Connect Timeout=3 limits the wait for an unreachable server to about three seconds.
-            TestStr = "uid=" + ConnSQL.StrUser + ";pwd=" + ConnSQL.StrPassword + " ;initial catalog=" + ConnSQL.StrDB + _
-                    ";data source=" + ConnSQL.StrServ + ";Connect Timeout=3;MultipleActiveResultSets=true;"
+            Dim TestBuilder As New SqlConnectionStringBuilder()
+            TestBuilder.UserID = ConnSQL.StrUser
+            TestBuilder.Password = ConnSQL.StrPassword
+            TestBuilder.InitialCatalog = ConnSQL.StrDB
+            TestBuilder.DataSource = ConnSQL.StrServ
+            TestBuilder.ConnectTimeout = 3
+            TestBuilder.MultipleActiveResultSets = True
+            TestStr = TestBuilder.ConnectionString
             PubConn = New SqlConnection(TestStr)
             PubConn.Open()
 
@@ -163,6 +169,7 @@ Public Class FrmsSysCnn
             Next
             Me.Cursor = Cursors.Default
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
             WriteErrorLogs(ex.ToString)
             MsgShow(ex, "06006", "无法找到SQL服务器名称。", "")
         End Try
