@@ -777,7 +777,8 @@ Module GLApp
                             If rowset2 Is Nothing Then Return ""
                             '考虑到itemclass中可能不存在该类别,以至于无法判断准确的核算项目。
                             If rowset2.Rows.Count = 0 AndAlso Id2 <> "" Then
-                                Return " - " & Id2
+                                strIFo = strIFo & " - " & Id2
+                                Continue For
                             End If
                             line2 = VIsDBNulls(rowset2.Rows(0).Item("Name"), 0)
 
@@ -1638,7 +1639,7 @@ Module GLApp
         Dim rstr As String
         Try
             cn_BegBal = 0 : cn_DeBal = 0 : cn_CrBal = 0 : cn_YtdDeBal = 0 : cn_YtdCrBal = 0 : cn_EndBal = 0
-            cn_BegBalFor = 0 : cn_DeBalFor = 0 : cn_CrBalFor = 0 : cn_YtdDeBalFor = 0 : cn_YtdCrBalFor = 0
+            cn_BegBalFor = 0 : cn_DeBalFor = 0 : cn_CrBalFor = 0 : cn_YtdDeBalFor = 0 : cn_YtdCrBalFor = 0 : cn_EndBalFor = 0
             cn_BegCrBal = 0 : cn_BegDeBal = 0 : cn_BegCrBalFor = 0 : cn_BegDeBalFor = 0
             If dtcn_Bal Is Nothing Then dtcn_Bal = getdtcn_Bal()
             rstr = "FYear='" & mFyear & "' and period='" & mPeriod & "' and AccountID='" & strAcct &
