@@ -119,8 +119,8 @@ Partial Module ModDTS
 						
 					Else
 						
-						' Here FID is lMaxId plus the source row index.
-						Call ExecuteAccess("Insert into cn_Account Values(" & lMaxId + iRow & ",'" & Replace(strtmp1, "'", "''") & "','" & Replace(strtmp2, "'", "''") & "','" & Replace(strtmp3, "'", "''") & "','',''," & iIsCash & ",0)", True)
+						' Here FID is lMaxId plus one.
+						Call ExecuteAccess("Insert into cn_Account Values(" & lMaxId + 1 & ",'" & Replace(strtmp1, "'", "''") & "','" & Replace(strtmp2, "'", "''") & "','" & Replace(strtmp3, "'", "''") & "','',''," & iIsCash & ",0)", True)
 						
 					End If
 				Next 
@@ -137,14 +137,14 @@ Partial Module ModDTS
 				' FNo counts from 0 separately within cash rows (-1) and within non-cash rows (0).
 				objCashRows = objDTDr.Select("FIsCash=" & -1)
 				If objCashRows Is Nothing Then Exit Sub
-				' When there are no cash rows the routine ends here, and non-cash rows keep their
-				' FNo.
-				If objCashRows.Length = 0 Then Exit Sub
+				' When there are no cash rows, only the non-cash rows are numbered.
+				If objCashRows.Length <> 0 Then
 				
 				For iRow = 0 To objCashRows.Length - 1
 					Call ExecuteAccess("UPDate cn_Account set FNo=" & iRow & " where AccountID='" & VIsDBNulls(objCashRows(iRow).Item("AccountID"), 0) & "' and CurrencyID='" & VIsDBNulls(objCashRows(iRow).Item("CurrencyID"), 0) & "' ", True)
 					
 				Next 
+				End If
 				
 				objCashRows = objDTDr.Select("FIsCash=" & 0)
 				If objCashRows Is Nothing Then Exit Sub
