@@ -192,9 +192,8 @@ Partial Module ModDTS
                                 someyear = VIsDBNulls(rs6.Rows(i2).Item("FYear"), 1)
                                 someperiod = VIsDBNulls(rs6.Rows(i2).Item("Period"), 1)
                                 ExecuteAccess("update balance set YTDDebit=Debit,YTDCredit=Credit Where FYear=" & someyear & " and period=1 and Base=0  and clsid='*' and DetailNumber='*' and AccountID='" & spid & "' and currencyid='" & scurrencyid & "'", False)
-                                ' Period 1 is excluded from this sum and keeps the YTD set just
-                                ' above.
-                                rs7 = SelectRecord("Select Sum(Debit)as sDebit,Sum(Credit)as sCredit From V_Balance  Where FYear=" & someyear & " and period<=" & someperiod & " and period<>1 and Base=0  and clsid='*' and DetailNumber='*' and AccountID='" & spid & "' and currencyid='" & scurrencyid & "'").Tables(0)
+                                ' The sum runs from period 1 up to this period.
+                                rs7 = SelectRecord("Select Sum(Debit)as sDebit,Sum(Credit)as sCredit From V_Balance  Where FYear=" & someyear & " and period<=" & someperiod & " and Base=0  and clsid='*' and DetailNumber='*' and AccountID='" & spid & "' and currencyid='" & scurrencyid & "'").Tables(0)
                                 If rs7.Rows.Count > 0 Then
                                     st = VIsDBNulls(rs7.Rows(0).Item("sDebit"), 1)
                                     ss = VIsDBNulls(rs7.Rows(0).Item("sCredit"), 1)
