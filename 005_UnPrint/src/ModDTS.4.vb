@@ -140,15 +140,19 @@ Partial Module ModDTS
                         DebitTotal = VIsDBNulls(rs.Rows(i).Item("sDebitTotal"), 1)
                         CreditTotal = VIsDBNulls(rs.Rows(i).Item("sCreditTotal"), 1)
                         If currencyid <> Utility.idsDummy Then
-                            If Not ExecuteAccess("insert into balance values('" & EscapeSqlText(accountid) & "','" & EscapeSqlText(Left(DetailNumber, 1)) & ",','" _
+                            If Not ExecuteAccess("insert into balance values('" & EscapeSqlText(accountid) & "','" & EscapeSqlText(Left(DetailNumber, 1)) & "','" _
                                 & EscapeSqlText(DetailNumber) & "','" & EscapeSqlText(currencyid) & "',0," & Fyear & "," & period & ",0," _
                                 & DebitTotal & "," & CreditTotal & "," & DebitTotal & "," & CreditTotal & "," & DebitTotal - CreditTotal & ")", 1) Then Exit For
                         End If
                         ' Example: DebitTotal 500 and CreditTotal 200 give YtdDebit 500, YtdCredit
                         ' 200 and EndBalance 300.
-                        If Not ExecuteAccess("insert into balance values('" & EscapeSqlText(accountid) & "','" & EscapeSqlText(Left(DetailNumber, 1)) & ",','" _
+                        rsBase = ModDTSCall.SelectRecord("select top 1 * from V_balance where fyear=" & Fyear & " and period=" & period _
+                         & " and DetailNumber='" & EscapeSqlText(DetailNumber) & "' and AccountID='" & EscapeSqlText(accountid) & "' and currencyid='" & EscapeSqlText(Utility.idsDummy) & "'").Tables(0)
+                        If rsBase.Rows.Count = 0 Then
+                            If Not ExecuteAccess("insert into balance values('" & EscapeSqlText(accountid) & "','" & EscapeSqlText(Left(DetailNumber, 1)) & "','" _
                                 & EscapeSqlText(DetailNumber) & "','" & Utility.idsDummy & "',0," & Fyear & "," & period & ",0," _
                                 & DebitTotal & "," & CreditTotal & "," & DebitTotal & "," & CreditTotal & "," & DebitTotal - CreditTotal & ")", 1) Then Exit For
+                        End If
                         ' Finds the latest earlier period of the same year in the voucher
                         ' currency. Only that currency's row is updated below. The idsDummy row
                         ' keeps BeginBalance 0 unless the voucher currency is idsDummy.
@@ -206,9 +210,8 @@ Partial Module ModDTS
                 period = VIsDBNulls(rs.Rows(i).Item("period"), 1)
                 ' Example: begbal 100, debit 40, credit 15 give endbal 125.
                 endbal = begbal + sDebitTotal - sCreditTotal
-                ' Rows are skipped when the signed sum is zero. This includes begbal -50 with
-                ' debit 30 and credit 20, not only all-zero rows.
-                If begbal + sDebitTotal + sCreditTotal = 0 Then Continue For
+                ' Rows are skipped only when the opening balance, debit and credit are all zero.
+                If begbal = 0 And sDebitTotal = 0 And sCreditTotal = 0 Then Continue For
                 ' Period 1 starts the year, so YTD equals the period's own totals. Other periods
                 ' get only Debit and Credit here.
                 If period = 1 Then
@@ -241,7 +244,7 @@ Partial Module ModDTS
                 Fyear = VIsDBNulls(rs.Rows(i).Item("Fyear"), 1)
                 period = VIsDBNulls(rs.Rows(i).Item("period"), 1)
                 endbal = begbal + sDebitTotal - sCreditTotal
-                If begbal + sDebitTotal + sCreditTotal = 0 Then Continue For
+                If begbal = 0 And sDebitTotal = 0 And sCreditTotal = 0 Then Continue For
                 If period = 1 Then
                     ModDTSCall.ExecuteAccess("Update Balance set Beginbalance=" & begbal & ",Debit=" & sDebitTotal & ",Credit=" & sCreditTotal _
                     & ",YtdDebit=" & sDebitTotal & ",YtdCredit=" & sCreditTotal _
