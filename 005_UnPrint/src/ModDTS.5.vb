@@ -66,7 +66,7 @@ Partial Module ModDTS
             ExecuteAccess("update balance set detailnumber=detailnumber+',' where detailnumber<>'*'", True)
             ExecuteAccess("update qtybal set detailnumber=detailnumber+',' where detailnumber<>'*'", True)
             ' Only voucher entries that have a detail number get the comma.
-            ExecuteAccess("update voucherentry set detailnumber=detailnumber+',' where iif(detailnumber,detailnumber,'')<>''", True)
+            ExecuteAccess("update voucherentry set detailnumber=detailnumber+',' where iif(isnull(detailnumber),'',detailnumber)<>''", True)
         Catch ex As Exception
             ' Failures are only logged, and the caller is not told.
             WriteErrorLogs(ex.ToString)
@@ -190,7 +190,7 @@ Partial Module ModDTS
                     ' The opening balance is used only when exactly one row matches; otherwise it
                     ' counts as zero.
                     If dttGL1.Rows.Count = 1 Then
-                        dblBeginBalance = VIsDBNulls(dttGL1.Rows(0).Item("beginbalance"), 0)
+                        dblBeginBalance = VIsDBNulls(dttGL1.Rows(0).Item("beginbalance"), 1)
                     Else
                         dblBeginBalance = 0
                     End If
