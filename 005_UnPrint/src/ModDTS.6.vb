@@ -51,6 +51,8 @@ Partial Module ModDTS
                     ' key.
                     If rsTmp.Rows.Count = 1 Then
                         sBeginQty = CDbl(VIsDBNulls(rsTmp.Rows(0)("BeginQty"), 0))
+                    Else
+                        sBeginQty = 0
                     End If
 
                     sDebitQty = CDbl(VIsDBNulls(rsKey.Rows(X)("sDebitQty"), 1))
@@ -324,11 +326,11 @@ Partial Module ModDTS
                     '先判断是否有表
                     rs = GetSelectRecord(DataBaseType.SQL, "select * from sysobjects  where  Upper(name)='" & QuoteSqlText(cSourceTable) & "'").Tables(0)
                     If rs Is Nothing Then Exit Sub
-                    If rs.Rows.Count = 0 Then Exit Sub
+                    If rs.Rows.Count = 0 Then Continue For
 
                     rs = GetSelectRecord(DataBaseType.SQL, "select * from " & QuoteSqlName(cSourceTable)).Tables(0)
                     If rs Is Nothing Then Exit Sub
-                    If rs.Rows.Count = 0 Then Exit Sub
+                    If rs.Rows.Count = 0 Then Continue For
 
                     For Y = 0 To rs.Rows.Count - 1
                         ' The item row holds the code, the type 'I', a key built in the query as
@@ -376,18 +378,18 @@ Partial Module ModDTS
                         '先判断是否有表
                         rs = GetSelectRecord(DataBaseType.SQL, "select * from sysobjects  where  Upper(name)='" & QuoteSqlText(cSourceTable) & "'").Tables(0)
                         If rs Is Nothing Then Exit Sub
-                        If rs.Rows.Count = 0 Then Exit Sub
+                        If rs.Rows.Count = 0 Then Continue For
                         rs = GetSelectRecord(DataBaseType.SQL, "select * from " & QuoteSqlName(cSourceTable)).Tables(0)
 
                     Else
-                        ' On the Access path, a table rejected by JudgeVerTable ends the whole
-                        ' import.
-                        If Not JudgeVerTable(SysAccPath, cSourceTable) Then Exit Sub
+                        ' On the Access path, a table rejected by JudgeVerTable is skipped and
+                        ' the next class is imported.
+                        If Not JudgeVerTable(SysAccPath, cSourceTable) Then Continue For
                         rs = GetSelectRecord(DataBaseType.Access, "select * from " & QuoteSqlName(cSourceTable)).Tables(0)
 
                     End If
                     If rs Is Nothing Then Exit Sub
-                    If rs.Rows.Count = 0 Then Exit Sub
+                    If rs.Rows.Count = 0 Then Continue For
 
                     For Y = 0 To rs.Rows.Count - 1
                         ' i_id becomes the item id, and the key is built in the query as 'I' +
