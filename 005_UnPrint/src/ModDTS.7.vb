@@ -58,6 +58,12 @@ Partial Module ModDTS
 & " Base=" & intMin & " and CurrencyID='" & Replace(strCurrencyID, "'", "''") & "' and Fyear=" & intFyear & " and Period=" & intPeriod & "  and BeginBalance=" & BeginBalance & " and Credit=" & Credit _
 & " and Debit=" & Debit & " and ytdcredit=" & YTDCredit & " and ytddebit=" & YTDDebit & " and endbalance=" & EndBalance & ""
                             ModDTSCall.ExecuteAccess(strErr, True)
+                            ' When the kept row holds the same values, the delete removed it too, so one copy is written back.
+                            If BeginBalance = CDbl(drRes(drRes.Length - 1)("BeginBalance")) AndAlso Credit = CDbl(drRes(drRes.Length - 1)("Credit")) AndAlso Debit = CDbl(drRes(drRes.Length - 1)("Debit")) _
+AndAlso YTDCredit = CDbl(drRes(drRes.Length - 1)("YTDCredit")) AndAlso YTDDebit = CDbl(drRes(drRes.Length - 1)("YTDDebit")) AndAlso EndBalance = CDbl(drRes(drRes.Length - 1)("Endbalance")) Then
+                                ModDTSCall.ExecuteAccess("Insert Into Balance (AccountID,ClsID,DetailNumber,CurrencyID,Base,Fyear,Period,BeginBalance,Credit,Debit,YTDCredit,YTDDebit,EndBalance) Values ('" & Replace(strAcID, "'", "''") & "','" & Replace(strClsID, "'", "''") & "','" & Replace(strDetail, "'", "''") _
+& "','" & Replace(strCurrencyID, "'", "''") & "'," & intMin & "," & intFyear & "," & intPeriod & "," & BeginBalance & "," & Credit & "," & Debit & "," & YTDCredit & "," & YTDDebit & "," & EndBalance & ")", True)
+                            End If
                         Next
                     End If
                 Next
@@ -98,6 +104,12 @@ Partial Module ModDTS
 & " CurrencyID='" & Replace(strCurrencyID, "'", "''") & "' and Fyear=" & intFyear & " and Period=" & intPeriod & "  and Beginqty=" & BeginBalance & " and Creditqty=" & Credit _
 & " and Debitqty=" & Debit & " and ytdcreditqty=" & YTDCredit & " and ytddebitqty=" & YTDDebit & " and endqty=" & EndBalance & ""
                             ModDTSCall.ExecuteAccess(strErr, True)
+                            ' When the kept row holds the same values, the delete removed it too, so one copy is written back.
+                            If BeginBalance = CDbl(drRes(drRes.Length - 1)("Beginqty")) AndAlso Credit = CDbl(drRes(drRes.Length - 1)("Creditqty")) AndAlso Debit = CDbl(drRes(drRes.Length - 1)("Debitqty")) _
+AndAlso YTDCredit = CDbl(drRes(drRes.Length - 1)("YTDCreditqty")) AndAlso YTDDebit = CDbl(drRes(drRes.Length - 1)("YTDDebitqty")) AndAlso EndBalance = CDbl(drRes(drRes.Length - 1)("Endqty")) Then
+                                ModDTSCall.ExecuteAccess("Insert Into QtyBal (AccountID,ClsID,DetailNumber,CurrencyID,Fyear,Period,Beginqty,Creditqty,Debitqty,YTDCreditqty,YTDDebitqty,Endqty) Values ('" & Replace(strAcID, "'", "''") & "','" & Replace(strClsID, "'", "''") & "','" & Replace(strDetail, "'", "''") _
+& "','" & Replace(strCurrencyID, "'", "''") & "'," & intFyear & "," & intPeriod & "," & BeginBalance & "," & Credit & "," & Debit & "," & YTDCredit & "," & YTDDebit & "," & EndBalance & ")", True)
+                            End If
                         Next
                     End If
                 Next
