@@ -35,7 +35,7 @@ Partial Module ModDTS
 									  "0 As Base1," & _
 									  "(Select Top 1 Acc_Year From SystemAcc) As FYear1," & _
 									   "'1' As Period1," & _
-									  "IIf(IsNull(BeginBalance),0.00,BeginBalance) As BeginBalance1," & _
+									  "IIf(IsNull(EndBalance),0.00,EndBalance) As BeginBalance1," & _
 									  "0.00 As Debit1," & _
 									  "0.00 As Credit1," & _
 									  "0.00 As YtdDebit1," & _
@@ -48,7 +48,7 @@ Partial Module ModDTS
 										"0 As Base1," & _
 										"(Select Top 1 Acc_Year From SystemAcc) As FYear1," & _
 										 "'1' As Period1," & _
-										"IIf(IsNull(BeginBalance),0.00,BeginBalance) As BeginBalance1," & _
+										"IIf(IsNull(EndBalance),0.00,EndBalance) As BeginBalance1," & _
 										"0.00 As Debit1," & _
 										"0.00 As Credit1," & _
 										"0.00 As YtdDebit1," & _
@@ -61,7 +61,7 @@ Partial Module ModDTS
 										"-1 As Base1," & _
 										"(Select Top 1 Acc_Year From SystemAcc) As FYear1," & _
 										 "'1' As Period1," & _
-										"IIf(IsNull(BeginBalance),0.00,BeginBalance) As BeginBalance1," & _
+										"IIf(IsNull(EndBalance),0.00,EndBalance) As BeginBalance1," & _
 										"0.00 As Debit1," & _
 										"0.00 As Credit1," & _
 										"0.00 As YtdDebit1," & _
@@ -72,13 +72,13 @@ Partial Module ModDTS
 							   ")", True)
 
 			Dim strSql As String
-			' Parent roll-up. Accounts absent from SubAcct get the sums of every Balance row whose
+			' Parent roll-up. Accounts absent from SubAcct get the sums of every SubAcct Balance row whose
 			' AccountID starts with their NumberID, grouped per ClsID, DetailNumber, CurrencyID,
 			' Base and FYear. FYear is not filtered, so period 1 of every year is summed.
 			strSql = "SELECT Numberid, ClsID, DetailNumber, CurrencyID, Base, FYear, Period, Sum(BeginBalance) AS BeginBalance1, " & _
 				"Sum(Debit) AS Debit1, Sum(Credit) AS Credit1, Sum(YtdDebit) AS YtdDebit1, Sum(YtdCredit) AS YtdCredit1, " & _
 				"Sum(EndBalance) AS EndBalance1 FROM balance AS b, [SELECT numberid FROM account WHERE numberid not in(select accountid from subacct)]. AS a " & _
-				"WHERE(Left(b.accountid, Len(a.numberid)) = a.numberid And Period =1) GROUP BY Numberid, ClsID, " & _
+				"WHERE(Left(b.accountid, Len(a.numberid)) = a.numberid And Period =1 And b.accountid in (select accountid from subacct)) GROUP BY Numberid, ClsID, " & _
 				"DetailNumber, CurrencyID, Base, FYear, Period"
 			oDt = SelectRecord(strSql).Tables(0)
 			If oDt Is Nothing Then Exit Try
@@ -173,13 +173,12 @@ Partial Module ModDTS
 				strSql = "SELECT Numberid, ClsID, DetailNumber, CurrencyID, Base, FYear, Period, Sum(BeginBalance) AS BeginBalance1, " & _
 					"Sum(Debit) AS Debit1, Sum(Credit) AS Credit1, Sum(YtdDebit) AS YtdDebit1, Sum(YtdCredit) AS YtdCredit1, " & _
 					"Sum(EndBalance) AS EndBalance1 FROM balance AS b, [SELECT numberid FROM account WHERE numberid not in(select accountid from subacct)]. AS a " & _
-					"WHERE(Left(b.accountid, Len(a.numberid)) = a.numberid And Period = " & j & ") GROUP BY Numberid, ClsID, " & _
+					"WHERE(Left(b.accountid, Len(a.numberid)) = a.numberid And Period = " & j & " And b.accountid in (select accountid from subacct)) GROUP BY Numberid, ClsID, " & _
 					"DetailNumber, CurrencyID, Base, FYear, Period"
 				oDt = SelectRecord(strSql).Tables(0)
 				If oDt Is Nothing Then Exit Try
-				' Ending here also skips every later period, because the Try encloses the whole
-				' loop.
-				If oDt.Rows.Count = 0 Then Exit Try
+				' An empty result moves on to the next period.
+				If oDt.Rows.Count = 0 Then Continue For
 				For i = 0 To oDt.Rows.Count - 1
 					tDetail = GLApp.VIsDBNulls(oDt.Rows(i)("Detailnumber"), 0)
 					tAccount = GLApp.VIsDBNulls(oDt.Rows(i)("Numberid"), 0)
@@ -213,9 +212,8 @@ Partial Module ModDTS
 		' so such a row would never match "=0". IIf on a Null test yields 0 here. EndBalance is
 		' not covered.
 		Call ExecuteAccess("update balance set beginbalance=iif(beginbalance,beginbalance,0),Debit=iif(Debit,Debit,0),Credit=iif(Credit,Credit,0),YtdDebit=iif(YtdDebit,YtdDebit,0),YtdCredit=iif(YtdCredit,YtdCredit,0)", True)
-		' The sum is signed, so rows whose values cancel are removed too. For example,
-		' BeginBalance 100 and EndBalance -100 with no movement.
-		Call ExecuteAccess("delete from balance where beginbalance+debit+credit+ytddebit+ytdcredit+endbalance=0", True)
+		' Absolute values are summed, so only rows whose values are all zero are removed.
+		Call ExecuteAccess("delete from balance where abs(beginbalance)+abs(debit)+abs(credit)+abs(ytddebit)+abs(ytdcredit)+abs(endbalance)=0", True)
 
 		If g_SoftTag = 15 Then  '如果是长沙，需要特殊处理～～～～～～～～～～～～～～～～～～
 			Dim DtGs As DataTable
