@@ -28,6 +28,8 @@ Partial Module ModDTS
                 UpdateBalance()
             End If
         Catch ex As Exception
+            WriteErrorLogs(ex.ToString)
+            MsgShow(ex, "04010", "更新余额表失败。", "")
         End Try
     End Sub
     Private Sub UpdateBalance()
@@ -64,8 +66,8 @@ Partial Module ModDTS
             ' Quantities roll forward month by month like the amount balances, with no fiscal year
             ' filter and no Base column.
             For iMonth As Integer = 2 To 12
-                Dim dtPer As DataTable = SelectRecord(" SELECT AccountID,ClsID,DetailNumber,CurrencyID,FYear,Period, (Select top 1 EndQty From QtyBal Where AccountID=a.AccountID And DetailNumber=a.DetailNumber And CurrencyID=a.CurrencyID And Period=a.Period-1) AS BeginQty1, DebitQty+(Select top 1 YtdDebitQty From QtyBal Where AccountID=a.AccountID And ClsID=a.ClsID and DetailNumber=a.DetailNumber And CurrencyID=a.CurrencyID And Period=a.Period-1) AS YtdDebitQty1,CreditQty+(Select top 1 YtdCreditQty From QtyBal Where AccountID=a.AccountID " & _
-                " And DetailNumber=a.DetailNumber And CurrencyID=a.CurrencyID And Period=a.Period-1) AS YtdCreditQty1, BeginQty1+DebitQty-CreditQty As EndQty1 FROM QtyBal AS a Where a.Period=" & iMonth & "").Tables(0)
+                Dim dtPer As DataTable = SelectRecord(" SELECT AccountID,ClsID,DetailNumber,CurrencyID,FYear,Period, (Select top 1 EndQty From QtyBal Where AccountID=a.AccountID And ClsID=a.ClsID And DetailNumber=a.DetailNumber And CurrencyID=a.CurrencyID And Period=a.Period-1) AS BeginQty1, DebitQty+(Select top 1 YtdDebitQty From QtyBal Where AccountID=a.AccountID And ClsID=a.ClsID and DetailNumber=a.DetailNumber And CurrencyID=a.CurrencyID And Period=a.Period-1) AS YtdDebitQty1,CreditQty+(Select top 1 YtdCreditQty From QtyBal Where AccountID=a.AccountID " & _
+                " And ClsID=a.ClsID And DetailNumber=a.DetailNumber And CurrencyID=a.CurrencyID And Period=a.Period-1) AS YtdCreditQty1, BeginQty1+DebitQty-CreditQty As EndQty1 FROM QtyBal AS a Where a.Period=" & iMonth & "").Tables(0)
                 If dtPer Is Nothing Then Exit Sub
                 For p As Integer = 0 To dtPer.Rows.Count - 1
                     ExecuteAccess("Update QtyBal set BeginQty=" & VIsDBNulls(dtPer.Rows(p)("BeginQty1"), 1) & ",YtdDebitQty=" & VIsDBNulls(dtPer.Rows(p)("YtdDebitQty1"), 1) & _
