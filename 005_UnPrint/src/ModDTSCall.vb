@@ -961,12 +961,12 @@ Module ModDTSCall
             GetRndString = String.Empty
             '设置初始字符
             k = "1234567890ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz"
-            j = Len(k) - 1
+            j = Len(k)
             ' Randomize with no argument seeds Rnd from the system timer.
             Randomize()
             For lngTemp = 1 To lngNum
-                ' Rnd() is in [0, 1) and j is 61, so Int(Rnd() * 61 + 1) picks a position from 1
-                ' to 61 in k. For example, Rnd() = 0.5 gives Int(31.5) = 31, the character "U".
+                ' Rnd() is in [0, 1) and j is 62, so Int(Rnd() * 62 + 1) picks a position from 1
+                ' to 62 in k. For example, Rnd() = 0.5 gives Int(32) = 32, the character "V".
                 GetRndString = GetRndString & _
                     Mid(k, Int(Rnd() * j + 1), 1)
             Next lngTemp
