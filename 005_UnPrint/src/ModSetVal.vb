@@ -150,6 +150,7 @@ Module ModSetVal
         Catch ex As Exception
             WriteErrorLogs(ex.ToString)
             MsgShow(ex, "02001", "账套文件没有找到。", "")
+            CheckSqlConn = False
             Exit Sub
         End Try
     End Sub
