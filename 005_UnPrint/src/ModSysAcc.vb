@@ -82,36 +82,48 @@ Module ModSysAcc
         Select Case dbType
             Case DataBaseType.SQL
                 Dim SqlCon As New SqlClient.SqlConnection(GetConnectionString(DataBaseType.SQL))
-                SqlCon.Open()
-                Dim adpSelect As New SqlDataAdapter(strSql, SqlCon)
-                adpSelect.Fill(dsReturn)
-                If SqlCon.State <> ConnectionState.Closed Then
-                    SqlCon.Close()
-                End If
+                Try
+                    SqlCon.Open()
+                    Dim adpSelect As New SqlDataAdapter(strSql, SqlCon)
+                    adpSelect.Fill(dsReturn)
+                Finally
+                    If SqlCon.State <> ConnectionState.Closed Then
+                        SqlCon.Close()
+                    End If
+                End Try
             Case DataBaseType.SysAccess
                 Dim OleCon As New OleDbConnection(GetConnectionString(DataBaseType.SysAccess))
-                OleCon.Open()
-                Dim adpSelect As New OleDbDataAdapter(strSql, OleCon)
-                adpSelect.Fill(dsReturn)
-                If OleCon.State <> ConnectionState.Closed Then
-                    OleCon.Close()
-                End If
+                Try
+                    OleCon.Open()
+                    Dim adpSelect As New OleDbDataAdapter(strSql, OleCon)
+                    adpSelect.Fill(dsReturn)
+                Finally
+                    If OleCon.State <> ConnectionState.Closed Then
+                        OleCon.Close()
+                    End If
+                End Try
             Case DataBaseType.PwdAccess
                 Dim OleCon As New OleDbConnection(GetConnectionString(DataBaseType.PwdAccess))
-                OleCon.Open()
-                Dim adpSelect As New OleDbDataAdapter(strSql, OleCon)
-                adpSelect.Fill(dsReturn)
-                If OleCon.State <> ConnectionState.Closed Then
-                    OleCon.Close()
-                End If
+                Try
+                    OleCon.Open()
+                    Dim adpSelect As New OleDbDataAdapter(strSql, OleCon)
+                    adpSelect.Fill(dsReturn)
+                Finally
+                    If OleCon.State <> ConnectionState.Closed Then
+                        OleCon.Close()
+                    End If
+                End Try
             Case DataBaseType.Access
                 Dim OleCon As New OleDbConnection(GetConnectionString(DataBaseType.Access))
-                OleCon.Open()
-                Dim adpSelect As New OleDbDataAdapter(strSql, OleCon)
-                adpSelect.Fill(dsReturn)
-                If OleCon.State <> ConnectionState.Closed Then
-                    OleCon.Close()
-                End If
+                Try
+                    OleCon.Open()
+                    Dim adpSelect As New OleDbDataAdapter(strSql, OleCon)
+                    adpSelect.Fill(dsReturn)
+                Finally
+                    If OleCon.State <> ConnectionState.Closed Then
+                        OleCon.Close()
+                    End If
+                End Try
         End Select
         Return dsReturn
     End Function
@@ -218,6 +230,7 @@ Module ModSysAcc
                 t_width = gfx.MeasureString(MyDataGrid.Item(i, col).ToString, MyDataGrid.Font, 500, test_format)
                 If t_width.Width > maxwidth Then maxwidth = t_width.Width
             Next i
+            gfx.Dispose()
             gfx = Nothing
             MyDataGrid.TableStyles(TableName).GridColumnStyles(col).Width = maxwidth + 35
         Catch ex As Exception
@@ -244,10 +257,12 @@ Module ModSysAcc
     End Function
     '读取oracle连接信息
     Public Function ReadOraConnInfo() As Boolean
+        Dim bDecrypted As Boolean = False
         Try
             Crypt = New Encrypto("Rijndael")
             Crypt.SourceFileName = FInfoPath
             Crypt.DecryptFile(InfoKeys)
+            bDecrypted = True
             Dim ds As New System.Data.DataSet
             ds.ReadXml(FInfoPath, XmlReadMode.ReadSchema)
             Dim OraDt As DataTable = ds.Tables("OraIni")
@@ -255,7 +270,7 @@ Module ModSysAcc
             Dim sUserName As String = ReadIni("SelUserName")
             If sUserName = "" Then Exit Try
             If ModSetVal.g_SoftNameID = "" Then Exit Try
-            Dim dr() As DataRow = OraDt.Select("FUserName='" & sUserName & "' And SoftNameID='" & ModSetVal.g_SoftNameID & "'")
+            Dim dr() As DataRow = OraDt.Select("FUserName='" & Replace(sUserName, "'", "''") & "' And SoftNameID='" & ModSetVal.g_SoftNameID & "'")
             If dr Is Nothing Then Exit Try
             If dr.Length = 0 Then
                 ConnOra.StrDB = ""
@@ -265,6 +280,7 @@ Module ModSysAcc
                 ConnOra.StrUser = ""
                 ConnOra.StrPw = ""
                 Crypt.EncryptFile(InfoKeys)
+                bDecrypted = False
                 Return False
             End If
             For i = 0 To dr.Length - 1
@@ -276,6 +292,7 @@ Module ModSysAcc
                 ConnOra.StrPw = dr(i).Item("FPw")
             Next
             Crypt.EncryptFile(InfoKeys)
+            bDecrypted = False
             If ds IsNot Nothing Then
                 ds = Nothing
             End If
@@ -284,16 +301,20 @@ Module ModSysAcc
             WriteErrorLogs(ex.ToString)
             MsgShow(ex, "06017", "获取连接配置文件信息错误。", "")
             Return False
+        Finally
+            If bDecrypted Then Crypt.EncryptFile(InfoKeys)
         End Try
     End Function
     '写入oracle连接信息到配置文件中
     Public Sub WriteOraConnInfo()
+        Dim bDecrypted As Boolean = False
         Try
             Dim newConn As System.Data.DataRow
             Dim ds As New System.Data.DataSet
             Crypt = New Encrypto("Rijndael")
             Crypt.SourceFileName = FInfoPath
             Crypt.DecryptFile(InfoKeys)
+            bDecrypted = True
             ds.ReadXml(FInfoPath, XmlReadMode.ReadSchema)
             Dim OraDt As DataTable = ds.Tables("OraIni")
             If OraDt Is Nothing Then Exit Try
@@ -301,7 +322,7 @@ Module ModSysAcc
             If sUserName = "" Then Exit Try
             If ModSetVal.g_SoftNameID = "" Then Exit Try
 
-            Dim dr() As DataRow = OraDt.Select("FUserName='" & sUserName & "' And SoftNameID='" & ModSetVal.g_SoftNameID & "'")
+            Dim dr() As DataRow = OraDt.Select("FUserName='" & Replace(sUserName, "'", "''") & "' And SoftNameID='" & ModSetVal.g_SoftNameID & "'")
             If dr Is Nothing Then Exit Try
             If dr.Length > 0 Then
                 newConn = dr(0)
@@ -323,6 +344,7 @@ Module ModSysAcc
             ds.AcceptChanges()
             ds.WriteXml(FInfoPath, XmlWriteMode.WriteSchema)
             Crypt.EncryptFile(InfoKeys)
+            bDecrypted = False
             WriteIni("OraDBName" & sUserName, ConnOra.StrDB)
             If ds IsNot Nothing Then
                 ds = Nothing
@@ -330,6 +352,8 @@ Module ModSysAcc
         Catch ex As Exception
             WriteErrorLogs(ex.ToString)
             MsgShow(ex, "06018", "写入连接配置文件信息错误。", "")
+        Finally
+            If bDecrypted Then Crypt.EncryptFile(InfoKeys)
         End Try
     End Sub
     '用sqlDMO连接sql server
@@ -356,11 +380,13 @@ Module ModSysAcc
     End Function
     '读取Sqlserver连接信息
     Public Function ReadSqlServerConnXML() As Boolean
+        Dim bDecrypted As Boolean = False
         Try
             If Not System.IO.File.Exists(FInfoPath) Then Exit Try
             Crypt = New Encrypto("Rijndael")
             Crypt.SourceFileName = FInfoPath
             Crypt.DecryptFile(InfoKeys)
+            bDecrypted = True
             Dim ds As New System.Data.DataSet
             ds.ReadXml(FInfoPath, XmlReadMode.ReadSchema)
             Dim OraDt As DataTable = ds.Tables("SQLServerIni")
@@ -368,7 +394,7 @@ Module ModSysAcc
             Dim sUserName As String = ReadIni("SelUserName")
             If sUserName = "" Then Exit Try
             If ModSetVal.g_SoftNameID = "" Then Exit Try
-            Dim dr() As DataRow = OraDt.Select("UserName='" & sUserName & "' And SoftNameID='" & ModSetVal.g_SoftNameID & "'")
+            Dim dr() As DataRow = OraDt.Select("UserName='" & Replace(sUserName, "'", "''") & "' And SoftNameID='" & ModSetVal.g_SoftNameID & "'")
             If dr Is Nothing Then Exit Try
             If dr.Length = 0 Then
                 ConnSQL.StrServ = "(local)"
@@ -376,6 +402,7 @@ Module ModSysAcc
                 ConnSQL.StrPassword = ""
                 ConnSQL.WinOrSqlSer = False
                 Crypt.EncryptFile(InfoKeys)
+                bDecrypted = False
                 Return False
             End If
             For i = 0 To dr.Length - 1
@@ -385,6 +412,7 @@ Module ModSysAcc
                 ConnSQL.WinOrSqlSer = dr(i).Item("Tusted")
             Next
             Crypt.EncryptFile(InfoKeys)
+            bDecrypted = False
             If ds IsNot Nothing Then
                 ds = Nothing
             End If
@@ -393,15 +421,19 @@ Module ModSysAcc
             WriteErrorLogs(ex.ToString)
             MsgShow(ex, "06013", "获取连接配置文件信息错误。", "")
             Return False
+        Finally
+            If bDecrypted Then Crypt.EncryptFile(InfoKeys)
         End Try
     End Function
 
     Public Function ReadSIniInfo() As Boolean
+        Dim bDecrypted As Boolean = False
         Try
             If Not System.IO.File.Exists(FSIniPath) Then Exit Try
             Crypt = New Encrypto("Rijndael")
             Crypt.SourceFileName = FSIniPath
             Crypt.DecryptFile(SIniKeys)
+            bDecrypted = True
             Dim ds As New System.Data.DataSet
             ds.ReadXml(FSIniPath, XmlReadMode.ReadSchema)
             Dim OraDt As DataTable = ds.Tables("SQLConfig")
@@ -409,7 +441,7 @@ Module ModSysAcc
             Dim sUserName As String = ReadIni("SelUserName")
             If sUserName = "" Then Exit Try
             If ModSetVal.g_SoftNameID = "" Then Exit Try
-            Dim dr() As DataRow = OraDt.Select("UserName='" & sUserName & "' And SoftNameID='" & ModSetVal.g_SoftNameID & "'")
+            Dim dr() As DataRow = OraDt.Select("UserName='" & Replace(sUserName, "'", "''") & "' And SoftNameID='" & ModSetVal.g_SoftNameID & "'")
             If dr Is Nothing Then Exit Try
             If dr.Length = 0 Then
                 ConnSQL.StrServ = "(local)"
@@ -418,6 +450,7 @@ Module ModSysAcc
                 ConnSQL.StrPassword = ""
                 ConnSQL.WinOrSqlSer = True
                 Crypt.EncryptFile(SIniKeys)
+                bDecrypted = False
                 Return False
             End If
             For i = 0 To dr.Length - 1
@@ -428,6 +461,7 @@ Module ModSysAcc
                 ConnSQL.WinOrSqlSer = True
             Next
             Crypt.EncryptFile(SIniKeys)
+            bDecrypted = False
             If ds IsNot Nothing Then
                 ds = Nothing
             End If
@@ -436,15 +470,19 @@ Module ModSysAcc
             WriteErrorLogs(ex.ToString)
             MsgShow(ex, "06013", "获取连接配置文件信息错误。", "")
             Return False
+        Finally
+            If bDecrypted Then Crypt.EncryptFile(SIniKeys)
         End Try
     End Function
     '读取sqlserver连接信息
     Public Function ReadSqlServerConnInfo() As Boolean
+        Dim bDecrypted As Boolean = False
         Try
             If Not System.IO.File.Exists(FConnPath) Then Exit Try
             Crypt = New Encrypto("Rijndael")
             Crypt.SourceFileName = FConnPath
             Crypt.DecryptFile(ConnKeys)
+            bDecrypted = True
             Dim ds As New System.Data.DataSet
             ds.ReadXml(FConnPath, XmlReadMode.ReadSchema)
             Dim OraDt As DataTable = ds.Tables("SQLServerIni")
@@ -452,7 +490,7 @@ Module ModSysAcc
             Dim sUserName As String = ReadIni("SelUserName")
             If sUserName = "" Then Exit Try
             If ModSetVal.g_SoftNameID = "" Then Exit Try
-            Dim dr() As DataRow = OraDt.Select("UserName='" & sUserName & "' And SoftNameID='" & ModSetVal.g_SoftNameID & "'")
+            Dim dr() As DataRow = OraDt.Select("UserName='" & Replace(sUserName, "'", "''") & "' And SoftNameID='" & ModSetVal.g_SoftNameID & "'")
             If dr Is Nothing Then Exit Try
             If dr.Length = 0 Then
                 ConnSQL.StrServ = "(local)"
@@ -460,6 +498,7 @@ Module ModSysAcc
                 ConnSQL.StrPassword = ""
                 ConnSQL.WinOrSqlSer = False
                 Crypt.EncryptFile(ConnKeys)
+                bDecrypted = False
                 Return False
             End If
             For i = 0 To dr.Length - 1
@@ -469,6 +508,7 @@ Module ModSysAcc
                 ConnSQL.WinOrSqlSer = dr(i).Item("Tusted")
             Next
             Crypt.EncryptFile(ConnKeys)
+            bDecrypted = False
             If ds IsNot Nothing Then
                 ds = Nothing
             End If
@@ -477,10 +517,13 @@ Module ModSysAcc
             WriteErrorLogs(ex.ToString)
             MsgShow(ex, "06013", "获取连接配置文件信息错误。", "")
             Return False
+        Finally
+            If bDecrypted Then Crypt.EncryptFile(ConnKeys)
         End Try
     End Function
     '写入sqlserver连接信息到配置文件中
     Public Sub WriteSqlServerConnXML()
+        Dim bDecrypted As Boolean = False
         Try
             If Not System.IO.File.Exists(FInfoPath) Then Exit Try
             Dim newConn As System.Data.DataRow
@@ -488,6 +531,7 @@ Module ModSysAcc
             Crypt = New Encrypto("Rijndael")
             Crypt.SourceFileName = FInfoPath
             Crypt.DecryptFile(InfoKeys)
+            bDecrypted = True
             ds.ReadXml(FInfoPath, XmlReadMode.ReadSchema)
             Dim OraDt As DataTable = ds.Tables("SQLServerIni")
             If OraDt Is Nothing Then Exit Try
@@ -495,7 +539,7 @@ Module ModSysAcc
             If sUserName = "" Then Exit Try
             If ModSetVal.g_SoftNameID = "" Then Exit Try
 
-            Dim dr() As DataRow = OraDt.Select("UserName='" & sUserName & "' And SoftNameID='" & ModSetVal.g_SoftNameID & "'")
+            Dim dr() As DataRow = OraDt.Select("UserName='" & Replace(sUserName, "'", "''") & "' And SoftNameID='" & ModSetVal.g_SoftNameID & "'")
             If dr Is Nothing Then Exit Try
             If dr.Length > 0 Then
                 newConn = dr(0)
@@ -514,6 +558,7 @@ Module ModSysAcc
             ds.AcceptChanges()
             ds.WriteXml(FInfoPath, XmlWriteMode.WriteSchema)
             Crypt.EncryptFile(InfoKeys)
+            bDecrypted = False
             WriteIni("SQLSrvName" & sUserName & ModSetVal.g_SoftNameID, ConnSQL.StrServ)
             If ds IsNot Nothing Then
                 ds = Nothing
@@ -521,10 +566,13 @@ Module ModSysAcc
         Catch ex As Exception
             WriteErrorLogs(ex.ToString)
             MsgShow(ex, "06014", "写入连接配置文件信息错误。", "")
+        Finally
+            If bDecrypted Then Crypt.EncryptFile(InfoKeys)
         End Try
     End Sub
 
     Public Sub WriteSIniInfo()
+        Dim bDecrypted As Boolean = False
         Try
             If Not System.IO.File.Exists(FSIniPath) Then Exit Try
             Dim newConn As System.Data.DataRow
@@ -532,6 +580,7 @@ Module ModSysAcc
             Crypt = New Encrypto("Rijndael")
             Crypt.SourceFileName = FSIniPath
             Crypt.DecryptFile(SIniKeys)
+            bDecrypted = True
             ds.ReadXml(FSIniPath, XmlReadMode.ReadSchema)
             Dim OraDt As DataTable = ds.Tables("SQLConfig")
             If OraDt Is Nothing Then Exit Try
@@ -539,7 +588,7 @@ Module ModSysAcc
             If sUserName = "" Then Exit Try
             If ModSetVal.g_SoftNameID = "" Then Exit Try
 
-            Dim dr() As DataRow = OraDt.Select("UserName='" & sUserName & "' And SoftNameID='" & ModSetVal.g_SoftNameID & "'")
+            Dim dr() As DataRow = OraDt.Select("UserName='" & Replace(sUserName, "'", "''") & "' And SoftNameID='" & ModSetVal.g_SoftNameID & "'")
             If dr Is Nothing Then Exit Try
             If dr.Length > 0 Then
                 newConn = dr(0)
@@ -558,6 +607,7 @@ Module ModSysAcc
             ds.AcceptChanges()
             ds.WriteXml(FSIniPath, XmlWriteMode.WriteSchema)
             Crypt.EncryptFile(SIniKeys)
+            bDecrypted = False
             WriteIni("SQLSrvNameInfo2" & sUserName & ModSetVal.g_SoftNameID, ConnSQL.StrServ)
             If ds IsNot Nothing Then
                 ds = Nothing
@@ -565,10 +615,13 @@ Module ModSysAcc
         Catch ex As Exception
             WriteErrorLogs(ex.ToString)
             MsgShow(ex, "06014", "写入连接配置文件信息错误。", "")
+        Finally
+            If bDecrypted Then Crypt.EncryptFile(SIniKeys)
         End Try
     End Sub
     '写入sqlserver连接信息到配置文件中
     Public Sub WriteSqlServerConnInfo()
+        Dim bDecrypted As Boolean = False
         Try
             If Not System.IO.File.Exists(FConnPath) Then Exit Try
             Dim newConn As System.Data.DataRow
@@ -576,6 +629,7 @@ Module ModSysAcc
             Crypt = New Encrypto("Rijndael")
             Crypt.SourceFileName = FConnPath
             Crypt.DecryptFile(ConnKeys)
+            bDecrypted = True
             ds.ReadXml(FConnPath, XmlReadMode.ReadSchema)
             Dim OraDt As DataTable = ds.Tables("SQLServerIni")
             If OraDt Is Nothing Then Exit Try
@@ -583,7 +637,7 @@ Module ModSysAcc
             If sUserName = "" Then Exit Try
             If ModSetVal.g_SoftNameID = "" Then Exit Try
 
-            Dim dr() As DataRow = OraDt.Select("UserName='" & sUserName & "' And SoftNameID='" & ModSetVal.g_SoftNameID & "'")
+            Dim dr() As DataRow = OraDt.Select("UserName='" & Replace(sUserName, "'", "''") & "' And SoftNameID='" & ModSetVal.g_SoftNameID & "'")
             If dr Is Nothing Then Exit Try
             If dr.Length > 0 Then
                 newConn = dr(0)
@@ -602,6 +656,7 @@ Module ModSysAcc
             ds.AcceptChanges()
             ds.WriteXml(FConnPath, XmlWriteMode.WriteSchema)
             Crypt.EncryptFile(ConnKeys)
+            bDecrypted = False
             WriteIni("SQLSrvNameInfo" & sUserName & ModSetVal.g_SoftNameID, ConnSQL.StrServ)
             If ds IsNot Nothing Then
                 ds = Nothing
@@ -609,6 +664,8 @@ Module ModSysAcc
         Catch ex As Exception
             WriteErrorLogs(ex.ToString)
             MsgShow(ex, "06014", "写入连接配置文件信息错误。", "")
+        Finally
+            If bDecrypted Then Crypt.EncryptFile(ConnKeys)
         End Try
     End Sub
     '读取配置文件指定信息
@@ -619,7 +676,7 @@ Module ModSysAcc
             If Not ds Is Nothing Then
                 Dim dt As System.Data.DataTable = ds.Tables("Ini")
                 Dim dr() As System.Data.DataRow
-                dr = dt.Select("FKeyName='" & KeyName & "'")
+                dr = dt.Select("FKeyName='" & Replace(KeyName, "'", "''") & "'")
                 If dr.Length > 0 Then
                     DefaultValue = dr(0).Item("FKeyValue")
                 End If
@@ -639,7 +696,7 @@ Module ModSysAcc
             ds.ReadXml(IniPath, XmlReadMode.ReadSchema)
             If ds Is Nothing Then Return Nothing
             Dim dt As System.Data.DataTable = ds.Tables("Ini")
-            Dim dr() As System.Data.DataRow = dt.Select("FKeyName='" & _KeyName & "'")
+            Dim dr() As System.Data.DataRow = dt.Select("FKeyName='" & Replace(_KeyName, "'", "''") & "'")
             Return dr
         Catch ex As Exception
             Return Nothing
@@ -655,9 +712,9 @@ Module ModSysAcc
                 Dim dt As System.Data.DataTable = Ds.Tables("Ini")
                 Dim newrow As System.Data.DataRow
                 Dim dr() As System.Data.DataRow
-                Dim str_filter As String = "FKeyName='" & KeyName & "'"
+                Dim str_filter As String = "FKeyName='" & Replace(KeyName, "'", "''") & "'"
                 If _filter <> "" Then
-                    str_filter = "FKeyName='" & KeyName & "' And FKeyValue='" & KeyValue & "'"
+                    str_filter = "FKeyName='" & Replace(KeyName, "'", "''") & "' And FKeyValue='" & Replace(KeyValue, "'", "''") & "'"
                 End If
                 dr = dt.Select(str_filter)
                 If dr.Length > 0 Then
