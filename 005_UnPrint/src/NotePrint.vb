@@ -248,8 +248,8 @@ Public Class NotePrint
             End If
             '计算当前打印机实际调整
             Dim rsPrinter As DataTable = getPrinterAdjust(Note.NotePrinterName)
-            If rsPrinter IsNot Nothing Then
-                ' A printer table with no rows throws here, and the handler below reports it.
+            If rsPrinter IsNot Nothing AndAlso rsPrinter.Rows.Count > 0 Then
+                ' Only a printer table with at least one row supplies the adjustment.
                 idjX = VIsDBNulls(rsPrinter.Rows(0)("FAdjustX"), 1)
                 idjY = VIsDBNulls(rsPrinter.Rows(0)("FAdjustY"), 1)
                 '关闭记录集
