@@ -145,7 +145,13 @@ Public Class NotesSelect
     End Sub
     Public Sub Clear()
         mNotes = New Collection
+        Dim oldControls(Me.Controls.Count - 1) As Control
+        Me.Controls.CopyTo(oldControls, 0)
         Me.Controls.Clear()
+        For Each c As Control In oldControls
+            If TypeOf c Is aNote Then RemoveHandler DirectCast(c, aNote).SelectNote, AddressOf Note_Select
+            c.Dispose()
+        Next
         Me.Refresh()
     End Sub
 
