@@ -284,7 +284,11 @@ Module PubModel
             ' Template files are expected to have a TemplateVer table with a TVer field.
             Dim rsld As dao.Recordset = ConnDB.OpenRecordset("select top 1 * from TemplateVer")
             If Not rsld Is Nothing Then
-                If (rsld.RecordCount = 0) Then Return ""
+                If (rsld.RecordCount = 0) Then
+                    rsld.Close()
+                    ConnDB.Close()
+                    Return ""
+                End If
                 getVerValue = CStr(rsld.Fields("TVer").Value)
                 rsld.Close()
                 ConnDB.Close()
@@ -310,7 +314,11 @@ Module PubModel
             ' the name are doubled so the name stays one SQL string literal.
             Dim rsld As dao.Recordset = ConnDB.OpenRecordset("SELECT Name FROM MSysObjects where Flags=0 and Type=1 and Name='" & Replace(mctable, "'", "''") & "'")
             If Not rsld Is Nothing Then
-                If (rsld.RecordCount = 0) Then Return False
+                If (rsld.RecordCount = 0) Then
+                    rsld.Close()
+                    ConnDB.Close()
+                    Return False
+                End If
                 rsld.Close()
                 ConnDB.Close()
             End If
@@ -591,7 +599,9 @@ Module PubModel
             "Password=" + TPassword + ";"
             ' GetTempFileName creates an empty .tmp file. Only the .mdb name built from it is used
             ' as the target, because JRO CompactDatabase fails if the target file already exists.
-            FILE_NEW_TEMP = System.IO.Path.GetTempFileName.Replace(".tmp", ".mdb")
+            Dim tmpFileName As String = System.IO.Path.GetTempFileName
+            System.IO.File.Delete(tmpFileName)
+            FILE_NEW_TEMP = tmpFileName.Replace(".tmp", ".mdb")
 
             ' The same connection string template is filled once with the source path and once
             ' with the target path.
