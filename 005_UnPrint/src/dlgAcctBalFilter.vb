@@ -115,6 +115,10 @@ Public Class dlgAcctBalFilter
             ' Setting the end year raises its ValueChanged, which then checks the periods against
             ' the new years.
             NumUpDoYear2.Value = NumUpDoYear1.Value
+        Else
+            ' Equal or earlier start year: check the periods against the current years. This also
+            ' runs when the end year handler pulls the start year down.
+            NumUpDoPeriod1_ValueChanged(sender, e)
         End If
     End Sub
 
