@@ -123,7 +123,7 @@ Public Class dlgBClFilter
                 Exit Sub
             End If
 
-            myStr = cbAcct.SelectedItem.Split(" ")
+            myStr = CStr(cbAcct.SelectedItem).Split(New Char() {" "c}, 2)
             ' Ordering by FID keeps the currency list in a stable order.
             tmpDtRs = SelectRecord("select CurrencyID from cn_account where AccountID='" & Replace(myStr(0).ToString, "'", "''") & "' and FAcctName='" & Replace(myStr(1).ToString, "'", "''") & "' and FIsCash=" & mIsCash & " order by FID").Tables(0)
 
@@ -178,9 +178,9 @@ Public Class dlgBClFilter
         If (cbAcct.Text = "" Or cbCury.Text = "") Then Exit Sub    '退出
 
         Try
-            ' mNo is reset, so a lookup that throws still closes with OK and mNo 0.
+            ' mNo is reset; a lookup that throws keeps the dialog open.
             mNo = 0
-            myRows = cbAcct.SelectedItem.Split(" ")
+            myRows = CStr(cbAcct.SelectedItem).Split(New Char() {" "c}, 2)
             mSql = "select top 1 * from cn_Account Where AccountID='" & Replace(myRows(0).ToString, "'", "''") & "' And " & "FAcctName='" & Replace(myRows(1).ToString, "'", "''") & "' And " & "CurrencyID='" & Replace(GetCyIDFromList(cbCury.Text, ""), "'", "''") & "' And FIsCash=" & mIsCash
             tmpDtRs = SelectRecord(mSql).Tables(0)
 
@@ -190,9 +190,10 @@ Public Class dlgBClFilter
             mNo = VIsDBNulls(tmpDtRs.Rows(0).Item("FNo"), 1)
         Catch ex As Exception
             PubModel.WriteErrorLogs(ex.ToString)
+            Exit Sub
         End Try
 
-        ' This is reached after a caught exception too.
+        ' A caught exception leaves before this point.
         Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 
@@ -276,6 +277,8 @@ Public Class dlgBClFilter
         ' Setting Year2 fires its handler, which also rechecks the periods for the new year.
         If Decimal.ToInt32(NumUpDoYear1.Value) > Decimal.ToInt32(NumUpDoYear2.Value) Then
             NumUpDoYear2.Value = NumUpDoYear1.Value
+        Else
+            NumUpDoPeriod1_ValueChanged(sender, e)
         End If
     End Sub
 
@@ -290,8 +293,8 @@ Public Class dlgBClFilter
         If mEndPeriod.Length < 2 Then
             mEndPeriod = "0" & mEndPeriod
         End If
-        ' Setting Year1 here fires its own handler, which then finds the years equal and does
-        ' nothing more.
+        ' Setting Year1 here fires its own handler, which then finds the years equal and rechecks
+        ' the periods.
         If Decimal.ToInt32(NumUpDoYear2.Value) < Decimal.ToInt32(NumUpDoYear1.Value) Then
             NumUpDoYear1.Value = NumUpDoYear2.Value
         Else
