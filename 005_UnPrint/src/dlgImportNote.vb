@@ -137,6 +137,7 @@ Public Class dlgImportNote
                         MessageBox.Show("不支持的模板类型。", "信息提示")
                         mShowErr = False
                     End If
+                    labType.Text = String.Empty
                     Return False
                 End If
             Catch ex As Exception
