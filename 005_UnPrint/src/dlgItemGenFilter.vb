@@ -174,6 +174,8 @@ Public Class dlgItemGenFilter
         ' for the new years.
         If Decimal.ToInt32(Me.NumUpDoYear1.Value) > Decimal.ToInt32(Me.NumUpDoYear2.Value) Then
             Me.NumUpDoYear2.Value = Me.NumUpDoYear1.Value
+        Else
+            NumUpDoPeriod1_ValueChanged(sender, e)
         End If
     End Sub
 
@@ -190,6 +192,7 @@ Public Class dlgItemGenFilter
         dlg.ShowDialog()
         Me.Cursor = Cursors.Default
         Me.cbItemStartID.Text = dlg.sResultItem
+        dlg.Dispose()
         dlg = Nothing
     End Sub
 
@@ -201,6 +204,7 @@ Public Class dlgItemGenFilter
         dlg.ShowDialog()
         Me.Cursor = Cursors.Default
         Me.cbItemEndID.Text = dlg.sResultItem
+        dlg.Dispose()
         dlg = Nothing
     End Sub
 
@@ -228,10 +232,11 @@ Public Class dlgItemGenFilter
         If mStartPeriod.Length < 2 Then mStartPeriod = "0" & mStartPeriod
         If mEndPeriod.Length < 2 Then mEndPeriod = "0" & mEndPeriod
 
-        ' The year is checked first. The period is only pulled into line when the years already
-        ' allow the end to come on or after the start.
+        ' The year is checked first. The periods are then pulled into line so the end comes on
+        ' or after the start.
         If Decimal.ToInt32(Me.NumUpDoYear2.Value) < Decimal.ToInt32(Me.NumUpDoYear1.Value) Then
             Me.NumUpDoYear1.Value = Me.NumUpDoYear2.Value
+            NumUpDoPeriod2_ValueChanged(sender, e)
         ElseIf Decimal.ToInt32(CDec(CStr(Me.NumUpDoYear2.Value) & mEndPeriod)) < Decimal.ToInt32(CDec(CStr(Me.NumUpDoYear1.Value) & mStartPeriod)) Then
             ' Setting the start period equal to the end period raises NumUpDoPeriod1_ValueChanged.
             ' That handler's strict comparison finds the values equal, so it changes nothing
