@@ -125,6 +125,7 @@ Public Class dlgItemSLFilter
         frmItem.ShowDialog()
         Me.Cursor = Cursors.Default
         cbItemStartID.Text = frmItem.sResultItem
+        frmItem.Dispose()
         frmItem = Nothing
     End Sub
 
@@ -136,6 +137,7 @@ Public Class dlgItemSLFilter
         frmItem.ShowDialog()
         Me.Cursor = Cursors.Default
         cbItemEndID.Text = frmItem.sResultItem
+        frmItem.Dispose()
         frmItem = Nothing
     End Sub
 
@@ -169,7 +171,8 @@ Public Class dlgItemSLFilter
         ' the years equal and does nothing.
         If CType(NumUpDoYear2.Value, Integer) < CType(NumUpDoYear1.Value, Integer) Then
             NumUpDoYear1.Value = NumUpDoYear2.Value
-        ElseIf CType(CType(NumUpDoYear2.Value & mEndPeriod, Decimal), Integer) < CType(CType(NumUpDoYear1.Value & mStartPeriod, Decimal), Integer) Then
+        End If
+        If CType(CType(NumUpDoYear2.Value & mEndPeriod, Decimal), Integer) < CType(CType(NumUpDoYear1.Value & mStartPeriod, Decimal), Integer) Then
             ' Setting a NumericUpDown's Value raises its ValueChanged, so the period handlers run
             ' again and re-check the order.
             NumUpDoPeriod1.Value = NumUpDoPeriod2.Value
