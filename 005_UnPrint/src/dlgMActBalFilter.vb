@@ -29,7 +29,7 @@ Public Class dlgMActBalFilter
             End If
             cmbCopmanyName.SelectedIndex = cmbCopmanyName.FindStringExact(cmbCopmanyName.Text)
         Catch e As Exception
-
+            MessageBox.Show(e.Message)
         End Try
     End Sub
 
@@ -135,10 +135,12 @@ Public Class dlgMActBalFilter
     End Sub
 
     Private Sub NumUpDoYear1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumUpDoYear1.ValueChanged
-        ' Only the years are compared here. Setting NumUpDoYear2 raises its own handler, which
-        ' then checks the periods.
+        ' Setting NumUpDoYear2 raises its own handler, which then checks the periods; otherwise
+        ' the periods are checked here.
         If Decimal.ToInt32(NumUpDoYear1.Value) > Decimal.ToInt32(NumUpDoYear2.Value) Then
             NumUpDoYear2.Value = NumUpDoYear1.Value
+        Else
+            NumUpDoPeriod1_ValueChanged(sender, e)
         End If
     End Sub
 
