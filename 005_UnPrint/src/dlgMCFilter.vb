@@ -151,6 +151,7 @@ Public Class dlgMCFilter
         Me.Cursor = Cursors.Default
         Me.cbItemStartID.Text = SelectItem.sResultItem
 
+        SelectItem.Dispose()
         SelectItem = Nothing
     End Sub
 
@@ -162,6 +163,7 @@ Public Class dlgMCFilter
         frm1.ShowDialog()
         Me.Cursor = Cursors.Default
         Me.cbItemEndID.Text = frm1.sResultItem
+        frm1.Dispose()
         frm1 = Nothing
 
     End Sub
@@ -186,7 +188,7 @@ Public Class dlgMCFilter
 
     Private Sub NumUpDoYear1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumUpDoYear1.ValueChanged
         ' Moving the start year past the end year pushes the end year up to match.
-        If Decimal.ToInt32(Me.NumUpDoYear1.Value) > Decimal.ToInt32(Me.NumUpDoYear2.Value) Then Me.NumUpDoYear2.Value = Me.NumUpDoYear1.Value
+        If Decimal.ToInt32(Me.NumUpDoYear1.Value) > Decimal.ToInt32(Me.NumUpDoYear2.Value) Then Me.NumUpDoYear2.Value = Me.NumUpDoYear1.Value Else NumUpDoPeriod1_ValueChanged(sender, e)
     End Sub
 
     Private Sub NumUpDoYear2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumUpDoYear2.ValueChanged
