@@ -20,6 +20,7 @@ Public Class dlgOpenNote
         dtNoteType = getNDFInfo("Select * From t_NoteType Where FNoteTypeID>0")
         If dtNoteType Is Nothing Then
             Me.DialogResult = DialogResult.Cancel
+            Exit Sub
         End If
 
         Try
@@ -65,6 +66,7 @@ Public Class dlgOpenNote
         dtNote = getNDFFiles()
         If dtNote Is Nothing Then
             Me.DialogResult = DialogResult.Cancel
+            Exit Sub
         End If
 
         Try
