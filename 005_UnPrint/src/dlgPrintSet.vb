@@ -284,9 +284,9 @@ Public Class dlgPrintSet
     Private m_nOrient As Integer
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        ' Any failing step is skipped and the following saves still run, and DialogResult is still
-        ' set to OK.
-        On Error Resume Next
+        ' Any failing step stops the save, logs the error and leaves the dialog open without
+        ' returning OK.
+        On Error GoTo ErrHandler
         Dim i As Integer, j As Integer
         m_sPrinterName = cbxPrinter.Text   '保存打印机名称
         If rdbVer.Checked Then
@@ -339,6 +339,11 @@ Public Class dlgPrintSet
         DialogResult = DialogResult.OK
         '保存核算单位信息
         Call setNotePrintINI(NotePrintINI.CommonInfo, "CompanyName", cbxCompany.Text)
+        Exit Sub
+ErrHandler:
+        WriteErrorLogs(Err.GetException().ToString)
+        DialogResult = DialogResult.None
+        MsgBox("保存套打设置出错。" & vbCrLf & Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
