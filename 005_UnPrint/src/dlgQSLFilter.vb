@@ -148,6 +148,7 @@ Public Class dlgQSLFilter
         frmSelectItem.ShowDialog()
         Me.Cursor = Cursors.Default
         cbItemStartID.Text = frmSelectItem.sResultItem
+        frmSelectItem.Dispose()
         frmSelectItem = Nothing
     End Sub
 
@@ -159,6 +160,7 @@ Public Class dlgQSLFilter
         frmSelectItem.ShowDialog()
         Me.Cursor = Cursors.Default
         cbItemEndID.Text = frmSelectItem.sResultItem
+        frmSelectItem.Dispose()
         frmSelectItem = Nothing
     End Sub
 
@@ -179,12 +181,14 @@ Public Class dlgQSLFilter
     End Sub
 
     ''' <summary>
-    ''' Only the years are compared here, and a later start year pushes the end year up. The
-    ''' designer limits both years to 1998 through 2099.
+    ''' A later start year pushes the end year up, and within the same year a later start period
+    ''' pushes the end period up. The designer limits both years to 1998 through 2099.
     ''' </summary>
     Private Sub NumUpDoYear1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumUpDoYear1.ValueChanged
         If Decimal.ToInt32(NumUpDoYear1.Value) > Decimal.ToInt32(NumUpDoYear2.Value) Then
             NumUpDoYear2.Value = NumUpDoYear1.Value
+        ElseIf Decimal.ToInt32(NumUpDoYear1.Value) = Decimal.ToInt32(NumUpDoYear2.Value) AndAlso NumUpDoPeriod1.Value > NumUpDoPeriod2.Value Then
+            NumUpDoPeriod2.Value = NumUpDoPeriod1.Value
         End If
     End Sub
 
