@@ -187,6 +187,7 @@ Public Class dlgSLFilter
         objSelctItem.ShowDialog()
         Me.Cursor = Cursors.Default
         cbItemStartID.Text = objSelctItem.sResultItem
+        objSelctItem.Dispose()
         objSelctItem = Nothing
     End Sub
 
@@ -199,6 +200,7 @@ Public Class dlgSLFilter
         objSelctItem.ShowDialog()
         Me.Cursor = Cursors.Default
         cbItemEndID.Text = objSelctItem.sResultItem
+        objSelctItem.Dispose()
         objSelctItem = Nothing
     End Sub
 
@@ -237,11 +239,12 @@ Public Class dlgSLFilter
         mEndPeriod = NumUpDoPeriod2.Value
         If mStartPeriod.Length < 2 Then mStartPeriod = "0" & mStartPeriod
         If mEndPeriod.Length < 2 Then mEndPeriod = "0" & mEndPeriod
-        ' A lower end year pulls the start year down. Only when the years already agree in order
-        ' is the start period pulled back to the end period.
+        ' A lower end year pulls the start year down. Then, if the start still lies past the end,
+        ' the start period is pulled back to the end period.
         If Decimal.ToInt32(NumUpDoYear2.Value) < Decimal.ToInt32(NumUpDoYear1.Value) Then
             NumUpDoYear1.Value = NumUpDoYear2.Value
-        ElseIf Decimal.ToInt32(CDec(CStr(NumUpDoYear2.Value) & mEndPeriod)) < Decimal.ToInt32(CDec(CStr(NumUpDoYear1.Value) & mStartPeriod)) Then
+        End If
+        If Decimal.ToInt32(CDec(CStr(NumUpDoYear2.Value) & mEndPeriod)) < Decimal.ToInt32(CDec(CStr(NumUpDoYear1.Value) & mStartPeriod)) Then
             NumUpDoPeriod1.Value = NumUpDoPeriod2.Value
         End If
     End Sub
