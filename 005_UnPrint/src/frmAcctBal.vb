@@ -60,6 +60,7 @@ Public Class frmAcctBal
 
 #Region "过程：打开筛选窗体"
     Private Sub AccountBalFilter()
+        If thAcctBalLdg IsNot Nothing AndAlso thAcctBalLdg.IsAlive Then Exit Sub
         With AcctBalFltTemp
             If .ShowDialog() <> DialogResult.OK Then
                 Exit Sub
@@ -831,11 +832,9 @@ Public Class frmAcctBal
                 dsSave = Nothing
             Next
 
-            ' Rows whose eight amounts add up to zero are left out. For example, BegDeBal 100,
-            ' BegCrBal -100 and all other amounts 0 give a sum of 0, so the row is dropped. The
-            ' sort by year and period keeps each period's rows together, which the print lookups
-            ' rely on.
-            Me.tAtBal = SelectRecord("select * from AcctBalTemp  where begdebal+begcrbal+debal+crbal+ytddebal+ytdcrbal+enddebal+endcrbal<>0 order by fyear,period,accountid,DetailNumber").Tables(0)
+            ' Rows whose eight amounts are all zero are left out. The sort by year and period keeps
+            ' each period's rows together, which the print lookups rely on.
+            Me.tAtBal = SelectRecord("select * from AcctBalTemp  where (begdebal<>0 or begcrbal<>0 or debal<>0 or crbal<>0 or ytddebal<>0 or ytdcrbal<>0 or enddebal<>0 or endcrbal<>0) order by fyear,period,accountid,DetailNumber").Tables(0)
             If tAtBal Is Nothing Then Exit Sub
 
             AcctCounts = tAtBal.Rows.Count
@@ -1018,7 +1017,7 @@ Public Class frmAcctBal
                 dsSave = Nothing
             Next
 
-            Me.tAtBal = SelectRecord("select * from AcctBalForTemp  where begdebal+begcrbal+debal+crbal+ytddebal+ytdcrbal+enddebal+endcrbal+begdebalFor+begcrbalFor+debalFor+crbalFor+ytddebalFor+ytdcrbalFor+enddebalFor+endcrbalFor<>0 order by fyear,period,accountid,DetailNumber").Tables(0)
+            Me.tAtBal = SelectRecord("select * from AcctBalForTemp  where (begdebal<>0 or begcrbal<>0 or debal<>0 or crbal<>0 or ytddebal<>0 or ytdcrbal<>0 or enddebal<>0 or endcrbal<>0 or begdebalFor<>0 or begcrbalFor<>0 or debalFor<>0 or crbalFor<>0 or ytddebalFor<>0 or ytdcrbalFor<>0 or enddebalFor<>0 or endcrbalFor<>0) order by fyear,period,accountid,DetailNumber").Tables(0)
 
             If tAtBal Is Nothing Then Exit Sub
 
@@ -1223,6 +1222,7 @@ Public Class frmAcctBal
 #Region "事件：frmAcctBal_Closed"
     Private Sub frmAcctBal_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
         Call gMainform.ChangeMenuState(MenuState.MainFormActive)
+        RemoveHandler gMainform.MenuItems.Click, AddressOf MenuItem_Click
         ' Empties the work table filled by RefreshLedger when the form closes.
         If Not ExecuteAccess("delete from AcctBalTemp", True) Then Exit Sub
     End Sub
@@ -1483,7 +1483,7 @@ Public Class frmAcctBal
         If msg.Msg = &HA3 Then Return '禁用左侧标题栏双击
 
 
-        If msg.Msg = &H3 AndAlso msg.WParam = &HF012 Then Return
+        If msg.Msg = &H112 AndAlso msg.WParam = &HF012 Then Return
         MyBase.WndProc(msg)
     End Sub
 End Class
