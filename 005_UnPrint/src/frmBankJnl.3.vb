@@ -27,9 +27,12 @@ Partial Public Class frmBankJnl
                     ' The flag is True only while this preview call runs, so code reached during
                     ' it can tell a continuous preview apart.
                     ChkNotePrintViewNext = True
-                    Me.BJnlNPrint.ButtonClick(NotePrint.MenuValue.PrintView)
-                    ChkNotePrintViewNext = False
-                    Me.Cursor = Cursors.Default
+                    Try
+                        Me.BJnlNPrint.ButtonClick(NotePrint.MenuValue.PrintView)
+                    Finally
+                        ChkNotePrintViewNext = False
+                        Me.Cursor = Cursors.Default
+                    End Try
                 Case "Filter" '过滤
                     CJnlldgFilter()
                 Case "ShowTree"
@@ -126,11 +129,11 @@ Partial Public Class frmBankJnl
                 mszText = g_DataV.mCredit
             Case "DebitFor"
                 mszText = g_DataV.mDebit
-                ' A row with no debit shows mAmountFor in the foreign debit column instead.
-                If g_DataV.mDebit = 0 Then mszText = g_DataV.mAmountFor
+                ' A row with a debit shows mAmountFor in the foreign debit column instead.
+                If g_DataV.mDebit <> 0 Then mszText = g_DataV.mAmountFor
             Case "CreditFor"
                 mszText = g_DataV.mCredit
-                If g_DataV.mCredit = 0 Then mszText = g_DataV.mAmountFor
+                If g_DataV.mCredit <> 0 Then mszText = g_DataV.mAmountFor
         End Select
         ' With balances hidden, Balance and DC are blanked here. The total rows below still set
         ' them again.
