@@ -44,8 +44,8 @@ Partial Public Class frmBankJnl
                 SaveCn_AllAcct(g_DataV.mAcctID, CyID, Cpos)
 
                 Dim Foundrws As DataRow()
-                ' dtAllCs still holds the rows loaded before this rebuild, because it is only
-                ' reloaded after the loop.
+                ' dtAllCs is reloaded here so it holds the rows just saved for this account.
+                dtAllCs = SelectRecord("select * from cn_AllBankAccTemp order by UID").Tables(0)
                 Foundrws = dtAllCs.Select("AccountID='" & g_DataV.mAcctID & "' And CurrencyID='" & CyID & "'")
                 ''/找出有多少笔记录
                 If Foundrws Is Nothing Then Return mEntryNums
@@ -175,6 +175,7 @@ Partial Public Class frmBankJnl
 
 
     Private Sub BJnlLdg_DblClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BJnlLdg.DblClick
+        Dim nFrmEdit As frmEditJnl = Nothing
 
         Try
             Dim Vchrinfo As String  ''凭证类型-凭证号
@@ -193,7 +194,7 @@ Partial Public Class frmBankJnl
 
             Dim strArr As String() = Vchrinfo.Split(CChar("-"))
 
-            Dim nFrmEdit As New frmEditJnl(Me.Text)
+            nFrmEdit = New frmEditJnl(Me.Text)
             nFrmEdit.seblExp = False
             nFrmEdit.seblAcct2 = False
             nFrmEdit.seblDetail = False
@@ -260,11 +261,12 @@ Partial Public Class frmBankJnl
 
                 RefreshLedgerData(ActiveAcctRow)
             End If
-            ' This runs only on the normal path. An exception above skips the Dispose.
+            ' This runs on the normal path. After an exception, the catch below disposes the form.
             If Not nFrmEdit Is Nothing Then nFrmEdit.Dispose()
 
         Catch ex As Exception
             WriteErrorLogs(ex.ToString)
+            If Not nFrmEdit Is Nothing Then nFrmEdit.Dispose()
             Exit Sub
         End Try
 
