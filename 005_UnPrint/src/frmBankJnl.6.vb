@@ -393,9 +393,9 @@ Partial Public Class frmBankJnl
                         strRowData = strRowData & VIsZero(cn_CrBal, 0)
                         strRowData = strRowData & strCnLeft & Utility.Z_
 
-                        ' Only the base amounts are compared. The foreign totals cn_DeBalFor and
-                        ' cn_CrBalFor do not affect whether the balance is blanked.
-                        If (cn_DeBal = cn_CrBal) And (cn_DeBal = cn_CrBal) And strCnLeft = "平" Then
+                        ' Both the base totals and the foreign totals cn_DeBalFor and cn_CrBalFor
+                        ' must balance before the balance is blanked.
+                        If (cn_DeBal = cn_CrBal) And (cn_DeBalFor = cn_CrBalFor) And strCnLeft = "平" Then
                             If CJnlFltTemp.schkShowBal0 Then
                                 strRowData = strRowData & gFormat(Nes(FEndBal)) & Utility.Z_
                                 strRowData = strRowData & gFormat(Nes(FEndBal_B)) & Utility.Z_
@@ -419,9 +419,9 @@ Partial Public Class frmBankJnl
                         strRowData = strRowData & VIsZero(cn_YtdCrBal, 0)
                         strRowData = strRowData & strCnLeft & Utility.Z_
 
-                        ' As with the period row, only the base year-to-date amounts decide the
-                        ' blanking. The foreign totals are not compared.
-                        If (cn_YtdDeBal = cn_YtdCrBal) And (cn_YtdDeBal = cn_YtdCrBal) And strCnLeft = "平" Then
+                        ' As with the period row, both the base and the foreign year-to-date
+                        ' totals must balance before the balance is blanked.
+                        If (cn_YtdDeBal = cn_YtdCrBal) And (cn_YtdDeBalFor = cn_YtdCrBalFor) And strCnLeft = "平" Then
                             If CJnlFltTemp.schkShowBal0 Then
                                 strRowData = strRowData & gFormat(Nes(FEndBal)) & Utility.Z_
                                 strRowData = strRowData & gFormat(Nes(FEndBal_B)) & Utility.Z_
