@@ -78,8 +78,8 @@ Partial Public Class frmBankJnl
                 drs = dtcn_Acct.Select("AccountID='" & SqlText(mAcctid) & "'")
                 If Not drs Is Nothing Then
                     If drs.Length > 0 Then
-                        AcctNameFYHMC = drs(0)("FYHMC")
-                        AcctNameFYHZH = drs(0)("FYHzh")
+                        AcctNameFYHMC = VIsDBNulls(drs(0)("FYHMC"), 0)
+                        AcctNameFYHZH = VIsDBNulls(drs(0)("FYHzh"), 0)
                     End If
                 End If
                 '正常显示或从未制单，显示余额及期初
@@ -193,7 +193,7 @@ Partial Public Class frmBankJnl
                                     "','" & SqlText(VIsDBNulls(drs(r)("AccountID2"), 0)) & "'," & _
                                     "'" & SqlText(VIsDBNulls(drs(r)("FAcctidside"), 0)) & "'," & mLedgerAmountFor & "," & mLedgerDebit & "," & mLedgerCredit & "," & _
                                     "'" & SqlText(VIsDBNulls(drs(r)("SettleType"), 0)) & "','" & SqlText(VIsDBNulls(drs(r)("SettleNo"), 0)) & "',0,0," & dtBal & "," & dtFBal & ",'" & SqlText(AcctNameFYHMC) & "','" & SqlText(AcctNameFYHZH) & _
-                                        "',0,0,0,0)", True) Then Exit For
+                                        "',0,0,0,0)", True) Then Exit Sub
                                 End If
 
                                 ' Period end date for the period and year-to-date rows. For
