@@ -46,9 +46,12 @@ Partial Public Class frmCashJnl
                     ' "NotePrintView" item makes the same call with it False, which is what tells
                     ' continuous preview apart from single preview.
                     ChkNotePrintViewNext = True
-                    CJnlNPrint.ButtonClick(NotePrint.MenuValue.PrintView)
-                    ChkNotePrintViewNext = False
-                    Cursor = Cursors.Default ' Cursor 改变为默认
+                    Try
+                        CJnlNPrint.ButtonClick(NotePrint.MenuValue.PrintView)
+                    Finally
+                        ChkNotePrintViewNext = False
+                        Cursor = Cursors.Default ' Cursor 改变为默认
+                    End Try
                 Case "Filter"
                     CJnlldgFilter()
                 Case "ShowTree"
@@ -148,13 +151,13 @@ Partial Public Class frmCashJnl
             Case "Credit"
                 mszText = g_DataV.mCredit
             Case "DebitFor"   '借方外币
-                mszText = g_DataV.mDebit
-                ' The foreign columns fall back to mAmountFor when the base amount on that side is
-                ' 0.
-                If g_DataV.mDebit = 0 Then mszText = g_DataV.mAmountFor
+                mszText = g_DataV.mAmountFor
+                ' The foreign columns show mAmountFor only when the base amount on that side is
+                ' not 0.
+                If g_DataV.mDebit = 0 Then mszText = 0
             Case "CreditFor"
-                mszText = g_DataV.mCredit '贷方外币
-                If g_DataV.mCredit = 0 Then mszText = g_DataV.mAmountFor
+                mszText = g_DataV.mAmountFor '贷方外币
+                If g_DataV.mCredit = 0 Then mszText = 0
         End Select
         'add 2006-05-08
         If CJnlFltTemp.schkDisplayMoney Then
