@@ -45,8 +45,8 @@ Partial Public Class frmCashJnl
                 strCyid = Trim(CStr(VIsDBNulls(dtCAcct.Rows(j).Item("CurrencyID"), 0)))
                 '插入数据库
                 SaveCn_AllAcct(g_DataV.mAcctID, strCyid, AllRecordNum)
-                ' This filters the dtAllCs loaded before this call, not the rows just inserted; it
-                ' is only reloaded after the loop.
+                ' dtAllCs is reloaded here so it holds the rows just saved for this account.
+                dtAllCs = SelectRecord("select * from cn_AllCashAccTemp order by UID").Tables(0)
                 dr = dtAllCs.Select("AccountID='" & g_DataV.mAcctID & "' And CurrencyID='" & strCyid & "'")
                 If dr Is Nothing Then Return orData
 
@@ -251,10 +251,10 @@ Partial Public Class frmCashJnl
             ' The ledger is reloaded only when the edit is confirmed.
             If EditJnlForm.ShowDialog() = Windows.Forms.DialogResult.OK Then RefreshLedgerData(ActiveAcctRow)
 
-            If EditJnlForm IsNot Nothing Then EditJnlForm.Dispose()
-
         Catch ex As Exception
             WriteErrorLogs(ex.ToString)
+        Finally
+            If EditJnlForm IsNot Nothing Then EditJnlForm.Dispose()
         End Try
     End Sub
 
