@@ -382,7 +382,7 @@ Partial Public Class frmCashJnl
 					If g_DataV.mExp = "   本 期 合 计" Then
 						strRowData = FormatFDate & Z_ & Z_ & "   本 期 合 计" & Z_ & Z_
 						strRowData = strRowData & Z_ & GLApp.VIsZero(cn_DeBalFor) & GLApp.VIsZero(cn_DeBal) & GLApp.VIsZero(cn_CrBalFor) & GLApp.VIsZero(cn_CrBal) & strTemp1 & Z_
-						If cn_DeBal = cn_CrBal And cn_DeBal = cn_CrBal And strTemp1 = "平" Then
+						If cn_DeBal = cn_CrBal And cn_DeBalFor = cn_CrBalFor And strTemp1 = "平" Then
 							If CJnlFltTemp.schkShowBal0 Then
 								strRowData = strRowData & gFormat(Nes(FEndBal)) & Z_ '立计,余计
 								strRowData = strRowData & gFormat(Nes(FEndBal_B)) & Z_
@@ -402,7 +402,7 @@ Partial Public Class frmCashJnl
 					If g_DataV.mExp = "   本 年 累 计" Then
 						strRowData = FormatFDate & Z_ & Z_ & "   本 年 累 计" & Z_ & Z_
 						strRowData = strRowData & Z_ & GLApp.VIsZero(cn_YtdDeBalFor) & GLApp.VIsZero(cn_YtdDeBal) & GLApp.VIsZero(cn_YtdCrBalFor) & GLApp.VIsZero(cn_YtdCrBal) & strTemp1 & Z_
-						If cn_YtdDeBal = cn_YtdCrBal And cn_YtdDeBal = cn_YtdCrBal And strTemp1 = "平" Then
+						If cn_YtdDeBal = cn_YtdCrBal And cn_YtdDeBalFor = cn_YtdCrBalFor And strTemp1 = "平" Then
 							If CJnlFltTemp.schkShowBal0 Then
 								strRowData = strRowData & gFormat(Nes(FEndBal)) & Z_ '立计,余计
 								strRowData = strRowData & gFormat(Nes(FEndBal_B)) & Z_
