@@ -26,7 +26,7 @@ Partial Public Class frmCashJnl
         Dim irow As Integer, strMsg As String
         Dim iSetPeriodCount As Integer
         Dim iPj_period As Integer, iFyear As Integer, dDeb As Double, dcre As Double, dBen As Double
-        Dim dtPj_date As DateTime, iDaysPeriod As Integer, dtDate2 As DateTime
+        Dim dtPj_date As DateTime, iDaysPeriod As Integer, dtDate2 As DateTime, dDayFor As Double
 
         Dim drPj_date() As DataRow, uRow As Integer
 
@@ -152,6 +152,7 @@ Partial Public Class frmCashJnl
                     If drPj_date.Length <= 0 Then GoTo next1
 
 
+                    dDayFor = 0
                     For uRow = 0 To drPj_date.Length - 1
                         irow = irow + 1
 
@@ -227,6 +228,7 @@ Partial Public Class frmCashJnl
 
 
                         If CJnlFltTemp.schkShowDBal Then
+                            dDayFor = dDayFor + dBen
                             ' If this returns False the entry loop ends, but the period and
                             ' year-to-date rows below are still written.
                             If Not getCn_DCDay(strDate, strCyID, dtDate2) Then Exit For
@@ -239,16 +241,18 @@ Partial Public Class frmCashJnl
 
 
                                     If ModDTSCall.ExecuteAccess("insert into cn_CashAccTemp values(" & irow & "," & iPj_period & _
-                                                    ",'" & dtDate2 & "','',0,'" & Replace(strCyID, "'", "''") & "',0,'   本 日 合 计','" & Replace(strAccID, "'", "''") & "','',''," & dBen & "," & _
+                                                    ",'" & dtDate2 & "','',0,'" & Replace(strCyID, "'", "''") & "',0,'   本 日 合 计','" & Replace(strAccID, "'", "''") & "','',''," & dDayFor & "," & _
                                                 cn_DeBalST & "," & _
                                                 cn_CrBalST & ",'','',0,0," & i & "," & j & ",0,0,0,0)", True) = False Then Exit Sub
+                                    dDayFor = 0
                                 End If
                             Else
                                 irow = irow + 1
                                 If ModDTSCall.ExecuteAccess("insert into cn_CashAccTemp values(" & irow & "," & iPj_period & _
-                                               ",'" & dtDate2 & "','',0,'" & Replace(strCyID, "'", "''") & "',0,'   本 日 合 计','" & Replace(strAccID, "'", "''") & "','',''," & dBen & "," & _
+                                               ",'" & dtDate2 & "','',0,'" & Replace(strCyID, "'", "''") & "',0,'   本 日 合 计','" & Replace(strAccID, "'", "''") & "','',''," & dDayFor & "," & _
                                            cn_DeBalST & "," & _
                                            cn_CrBalST & ",'','',0,0," & i & "," & j & ",0,0,0,0)", True) = False Then Exit Sub
+                                dDayFor = 0
 
 
                             End If
