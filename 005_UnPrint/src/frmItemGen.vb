@@ -33,6 +33,7 @@ Public Class frmItemGen
 
     '工具栏设置
     Private Sub LdgGenFilter()
+        If thItemGenLdg IsNot Nothing AndAlso thItemGenLdg.IsAlive Then Exit Sub
         If Not ItemGlFltTemp.ShowDialog() = DialogResult.OK Then Return
         LoadRefreshItemGenLdg()
         ItemGenLdg.Sel.Row = 3
@@ -115,9 +116,16 @@ Public Class frmItemGen
     Private Sub NotePrint1_QueryDate(ByRef BeginDate As Date, ByRef EndDate As Date) Handles IGenNotePrint.QueryDate
         If IGenCounts = 0 Then Return
         If tItemGen IsNot Nothing Then
-            BeginDate = CDate(tItemGen.Rows(0)("FYear") & "-" & tItemGen.Rows(0)("Period") & "-" & "01")
-            Dim lyear As Integer = CInt(tItemGen.Rows(IGenCounts - 1)("FYear"))
-            Dim lPeriod As Integer = CInt(tItemGen.Rows(IGenCounts - 1)("Period"))
+            Dim minYP As Integer = Integer.MaxValue
+            Dim maxYP As Integer = Integer.MinValue
+            For Each dr As DataRow In tItemGen.Rows
+                Dim yp As Integer = CInt(dr("FYear")) * 100 + CInt(dr("Period"))
+                If yp < minYP Then minYP = yp
+                If yp > maxYP Then maxYP = yp
+            Next
+            BeginDate = CDate((minYP \ 100) & "-" & (minYP Mod 100) & "-" & "01")
+            Dim lyear As Integer = maxYP \ 100
+            Dim lPeriod As Integer = maxYP Mod 100
             EndDate = CDate(lyear & "-" & lPeriod & "-" & DateTime.DaysInMonth(lyear, lPeriod))
         End If
     End Sub
@@ -128,10 +136,12 @@ Public Class frmItemGen
             If Not dtsn Is Nothing Then
                 If dtsn.Rows.Count = 0 Then Return
                 Dim j, i As Integer
+                Dim n As Integer = 0
                 For i = 0 To dtsn.Rows.Count - 1
                     Dim k As Integer = 2 * Convert.ToInt32(GLApp.VIsDBNulls(dtsn.Rows(i)("FRowCount"), 1))
                     For j = 0 To k
-                        tFind(j).CurrRow = j
+                        If n <= IGenCounts Then tFind(n).CurrRow = j
+                        n = n + 1
                     Next
                 Next
             End If
@@ -1077,6 +1087,7 @@ Public Class frmItemGen
             Next
         Catch ex As Exception
             WriteErrorLogs(ex.ToString)
+            Throw
         End Try
     End Sub
     Private Function chkItemLeven1Bals(ByRef mTableName As String, ByRef mFyear As Integer, ByRef mPeriod As Integer, ByRef mBase As Integer, _
@@ -1106,6 +1117,7 @@ Public Class frmItemGen
 
     Private Sub frmItemGen_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
         gMainform.ChangeMenuState(MenuState.MainFormActive)
+        RemoveHandler gMainform.MenuItems.Click, AddressOf MenuItem_Click
         ExecuteAccess("delete from ItemGLBalTemp", True)
     End Sub
 
@@ -1156,12 +1168,11 @@ Public Class frmItemGen
         Const WM_SYSCOMMAND As Integer = &H112
         Const SC_CLOSE As Integer = &HF060
         Const WM_NCLBUTTONDBLCLK As Integer = &HA3
-        Const WM_MOVE As Integer = &H3
         Const SC_DRAGMOVE As Integer = &HF012
 
         If (msg.Msg = WM_SYSCOMMAND) AndAlso (CInt(msg.WParam) = SC_CLOSE) Then Return
         If (msg.Msg = WM_NCLBUTTONDBLCLK) Then Return
-        If (msg.Msg = WM_MOVE) AndAlso (CInt(msg.WParam) = SC_DRAGMOVE) Then Return
+        If (msg.Msg = WM_SYSCOMMAND) AndAlso (CInt(msg.WParam) = SC_DRAGMOVE) Then Return
         MyBase.WndProc(msg)
     End Sub
 End Class
