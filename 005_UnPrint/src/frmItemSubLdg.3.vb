@@ -30,9 +30,12 @@ Partial Public Class frmItemSubLdg
                     ' The flag is true only while this preview call runs and is reset straight
                     ' after, so it never outlasts one continuous preview.
                     ChkNotePrintViewNext = True
-                    ISubNotePrint.ButtonClick(NotePrint.MenuValue.PrintView)
-                    ChkNotePrintViewNext = False
-                    Me.Cursor = Cursors.Default
+                    Try
+                        ISubNotePrint.ButtonClick(NotePrint.MenuValue.PrintView)
+                    Finally
+                        ChkNotePrintViewNext = False
+                        Me.Cursor = Cursors.Default
+                    End Try
                 Case "Filter" '过滤
                     SldgFilter()
                 Case "ShowTree"
@@ -127,11 +130,11 @@ Partial Public Class frmItemSubLdg
             Case "Credit" : mszText = g_DataV.mCredit
             Case "DebitFor"
                 mszText = g_DataV.mDebit
-                ' A foreign-currency column with no debit amount shows mAmountFor instead.
-                If g_DataV.mDebit = 0 Then mszText = g_DataV.mAmountFor
+                ' A foreign-currency column with a debit amount shows mAmountFor instead.
+                If g_DataV.mDebit <> 0 Then mszText = g_DataV.mAmountFor
             Case "CreditFor"
                 mszText = g_DataV.mCredit
-                If g_DataV.mCredit = 0 Then mszText = g_DataV.mAmountFor
+                If g_DataV.mCredit <> 0 Then mszText = g_DataV.mAmountFor
             Case "DC" : mszText = mStrBalanceFDC
             Case "Balance"
                 mszText = Nes(FEndBal_B)
