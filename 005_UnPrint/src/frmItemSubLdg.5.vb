@@ -147,6 +147,7 @@ Partial Public Class frmItemSubLdg
         ' 'A' and groupnumber 15. Val turns a non-numeric part into 0.
         vNum = Trim(ItemSLdg.Cell(ItemSLdg.Sel.Row, 2).Text)
         If vNum = "" Then Exit Sub
+        If vNum.Split("-").Length < 2 Then Exit Sub
 
 
 
