@@ -169,6 +169,7 @@ Partial Public Class frmItemSubLdg
             WriteErrorLogs(ex.ToString)
             '刷新失败
             _IsISubLdg = False
+            MsgShow(ex, "31005", "生成数据失败。", "")
         End Try
 
     End Sub
@@ -215,7 +216,7 @@ Partial Public Class frmItemSubLdg
                     ISubNotePrint.ShowNext = False
                     ISubNotePrint.ShowLast = False
                 End If
-            ElseIf mActiveAcctRow = SubAcctCount Then
+            ElseIf mActiveAcctRow = SubAcctCount - 1 Then
                 gMainform.MenuItems("ItemFirst").Enabled = True
                 gMainform.MenuItems("ItemPre").Enabled = True
                 gMainform.MenuItems("ItemNext").Enabled = False
@@ -260,7 +261,7 @@ Partial Public Class frmItemSubLdg
         ISubNotePrint.Enabled = False
         ItemSLdg.Enabled = False
         Control.CheckForIllegalCrossThreadCalls = False
-        Dim t1 As New Thread(AddressOf LoadItemSub)
+        Dim t1 As New Thread(Sub() Me.Invoke(New MethodInvoker(AddressOf LoadItemSub)))
         t1.Start()
 
         Do While t1.ThreadState <> ThreadState.Stopped
