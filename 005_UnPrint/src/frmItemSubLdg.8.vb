@@ -88,6 +88,7 @@ Partial Public Class frmItemSubLdg
                 If mDetailNumber <> idsDummy And mDetailNumber <> idsEmpty Then
                     If InStr(mDetailNumber, ",") > 0 Then
                         aItemID = mDetailNumber.Split(",")
+                        m_ItemID = String.Empty
                         For ia = 0 To aItemID.Length - 1
                             m_ItemID = m_ItemID & ",'" & CheckSQL(aItemID(ia).ToString) & "'"
                         Next
@@ -205,6 +206,8 @@ Partial Public Class frmItemSubLdg
 
                                 If newdr.Length > 0 Then
                                     istrExp = VIsDBNulls(newdr(0)("AccountID"), 0)
+                                Else
+                                    istrExp = String.Empty
                                 End If
 
                                 ipp = newdr2(i)("period")
