@@ -39,6 +39,7 @@ Public Class frmLdgGen
     End Sub
 
     Private Sub LdgGenFilter()
+        If thGenLdg IsNot Nothing AndAlso thGenLdg.IsAlive Then Exit Sub
         If GlFltTemp.ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
         LoadRefreshGenLdg()
         ' Row 3 is the first data row below the two header rows.
@@ -314,7 +315,11 @@ Public Class frmLdgGen
                 If Not GetDataRecordValue(mnCount) Then Exit Sub
             End If
 
-            lCurrRow = tFind(mnCount).CurrRow
+            If GlFltTemp.schkPrintByPage Then
+                lCurrRow = mnCount
+            Else
+                lCurrRow = tFind(mnCount).CurrRow
+            End If
             mEndDays = Date.DaysInMonth(g_DataV.mYear, g_DataV.mPeriod)
             d = String.Empty
             Select Case (lCurrRow - 1) Mod 2
@@ -499,6 +504,8 @@ Public Class frmLdgGen
                 Application.DoEvents()
                 Thread.Sleep(50)
             Loop
+            ' Two header rows plus one grid row per tGen row. Grid row n shows tGen row n - 3.
+            GenLdg.Face.Rows = GenCounts + 2
             Me.Cursor = System.Windows.Forms.Cursors.Default
             SetMsgString("")
             NotePrint1.Enabled = True
@@ -816,10 +823,10 @@ Public Class frmLdgGen
                     strCyHead = strCyHead & "本位币|"
                     ' Row 2 in multi-column mode has four blank fixed cells, then a run of
                     ' currency names: every list item but the last, followed by the base currency.
-                    ' The run is repeated three times, with one blank cell before the third run.
+                    ' The run is repeated three times, with two blank cells before the third run.
                     ' It must line up with the column offsets used in InitLdgColWidth and
                     ' SetLdgFormat.
-                    e.strRowData = e.strRowData & strCyHead & strCyHead & "|" & strCyHead
+                    e.strRowData = e.strRowData & strCyHead & strCyHead & "||" & strCyHead
                 ElseIf iCyMode = glTypeAllCy Or iCyMode = glTypeBaseCy Then
                     e.strRowData = "|||||||||方向|"
                 ElseIf iCyMode = glTypeForCy Then
@@ -1024,6 +1031,8 @@ Public Class frmLdgGen
 
             gsSql = String.Concat(gsSql, gsWhereSql)
             GenCounts = 0
+            tGen = Nothing
+            dtsn = Nothing
             GenLdg.Face.Rows = 2
             ' balancetemp is emptied before it is filled. If the delete or the insert fails,
             ' GenCounts stays 0 and the grid keeps only its header rows.
@@ -1065,8 +1074,6 @@ Public Class frmLdgGen
 
             GenCounts = tGen.Rows.Count
             If GenCounts = 0 Then Exit Sub
-            ' Two header rows plus one grid row per tGen row. Grid row n shows tGen row n - 3.
-            GenLdg.Face.Rows = GenCounts + 2
             ReDim tFind(GenCounts + 1)
 
             Dim strsql As String = String.Empty
@@ -1075,8 +1082,8 @@ Public Class frmLdgGen
             If GlFltTemp.schkObj = False Then
                 strsql = "Select AccountID,DetailNumber,Count(Period) as FRowCount from V_Balance" & gsWhereSql & " group by accountid,DetailNumber order by accountid"
             Else
-                strsql = "Select AccountID,DetailNumber,FYear,Period,Count(Period) as FRowCount from V_Balance" & gsWhereSql & " and AccountID in(select Distinct AccountID from V_Balance  where DetailNumber<>'*') group by accountid,DetailNumber,FYear,Period order by accountid,fyear,Period"
-                strsql &= " Union Select AccountID,Detailnumber,0,0,Count(Period) as FRowCount from V_Balance" & gsWhereSql & " and DetailNumber='*' and AccountID not in(select Distinct AccountID from V_Balance  where DetailNumber<>'*') group by AccountID,Detailnumber order by accountid,fyear,Period"
+                strsql = "Select AccountID,DetailNumber,Count(Period) as FRowCount from V_Balance" & gsWhereSql & " and AccountID in(select Distinct AccountID from V_Balance  where DetailNumber<>'*') group by accountid,DetailNumber"
+                strsql &= " Union Select AccountID,Detailnumber,Count(Period) as FRowCount from V_Balance" & gsWhereSql & " and DetailNumber='*' and AccountID not in(select Distinct AccountID from V_Balance  where DetailNumber<>'*') group by AccountID,Detailnumber order by accountid,DetailNumber"
             End If
 
             dtsn = SelectRecord(strsql).Tables(0)
@@ -1121,6 +1128,7 @@ Public Class frmLdgGen
 
     Private Sub frmldgGen_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Closed
         gMainform.ChangeMenuState(MenuState.MainFormActive)
+        RemoveHandler gMainform.MenuItems.Click, AddressOf MenuItem_Click
         ' balancetemp is cleared on close. RefreshLedger also clears it before every load.
         ExecuteAccess("delete from balancetemp", True)
     End Sub
@@ -1209,7 +1217,7 @@ Public Class frmLdgGen
         ' &HA3 is a left double-click in the non-client area. Double-clicking the title bar
         ' therefore does not maximize or restore the window.
         If msg.Msg = &HA3 Then Exit Sub
-        If msg.Msg = &H3 AndAlso CInt(msg.WParam) = &HF012 Then Exit Sub
+        If msg.Msg = &H112 AndAlso CInt(msg.WParam) = &HF012 Then Exit Sub
         MyBase.WndProc(msg)
     End Sub
 #End Region
