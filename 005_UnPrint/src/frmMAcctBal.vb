@@ -63,6 +63,7 @@ Public Class frmMAcctBal : Inherits frmCommon
 
     Private Sub AccountBalFilter()
 
+        If thAcctBalLdg IsNot Nothing AndAlso thAcctBalLdg.IsAlive Then Exit Sub
         ' Cancelling the filter keeps the current data.
         If AcctBalFltTemp.ShowDialog <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
@@ -202,7 +203,7 @@ Public Class frmMAcctBal : Inherits frmCommon
                 Case "ResetColWidth" : InitLdgColWidth()
                 Case "ToolBars" : ShowToolBars(NotePrint1)
                 ' Exports tAtBal as loaded, subtotal rows included.
-                Case "ExportExcel" : SaveToExcel(tAtBal, FTypes.AcctBal, Nothing, iCyMode, "", "")
+                Case "ExportExcel" : If AcctCounts > 0 Then SaveToExcel(tAtBal, FTypes.AcctBal, Nothing, iCyMode, "", "")
             End Select
         Catch err As Exception
             WriteErrorLogs(err.ToString())
@@ -394,15 +395,17 @@ Public Class frmMAcctBal : Inherits frmCommon
         mStrDetail = getmDetailNumber("")
 
         ' Builds the same key from the previous row so repeated keys print once. The detail test
-        ' and mStrDetail come from the current row, so for detail rows the comparison is
-        ' effectively on year, period and account only.
+        ' comes from the current row; for detail rows the key matches only when the previous row
+        ' has the same detail number.
         If (lRow - 3) > 0 Then
             If Not tAtBal Is Nothing Then
                 Dim drW As DataRow = tAtBal.Rows(lRow - 4)
                 strAcctValue = VIsDBNulls(drW.Item("Fyear"), 1) & "." & VIsDBNulls(drW.Item("Period"), 1) & Z_
                 If AcctBalFltTemp.schkObj Then
                     If CStr(g_DataV.mDetailID) <> idsEmpty And CStr(g_DataV.mDetailID) <> idsDummy Then
-                        strAcctValue &= Trim(VIsDBNulls(drW.Item("AccountID"), 0)) & Z_ & mStrDetail & Z_
+                        If CStr(VIsDBNulls(drW.Item("DetailNumber"), 0)) = CStr(g_DataV.mDetailID) Then
+                            strAcctValue &= Trim(VIsDBNulls(drW.Item("AccountID"), 0)) & Z_ & mStrDetail & Z_
+                        End If
                     Else
                         strAcctValue &= Trim(VIsDBNulls(drW.Item("AccountID"), 0)) + Z_ & VIsDBNulls(drW.Item("FullName"), 0) & Z_
                     End If
@@ -468,12 +471,13 @@ Public Class frmMAcctBal : Inherits frmCommon
             AccBalldg.Merge.UnMergeAll()
 
             Dim mCols As Integer
-            ' The first four columns span all header rows.
+            ' The leading columns (four, or three in the foreign-currency layout) span all header rows.
             mCols = 4 '固定列
 
             If iCyMode = glTypeForCy Then
                 ' Fixed rows equal the header rows so data scrolls beneath them.
                 AccBalldg.Face.FixedRows = 3
+                mCols = 3
                 For i As Integer = 1 To mCols
                     AccBalldg.Merge.MergeCell(1, i, 3, i)
                 Next
@@ -696,10 +700,9 @@ Public Class frmMAcctBal : Inherits frmCommon
                     Exit Sub
                 End If
             Next
-            ' A row is dropped when its eight amounts add up to zero. That covers all-zero rows,
-            ' and also rows whose amounts cancel, such as 50 and -50. Subtotal rows are filtered
+            ' A row is dropped when all eight of its amounts are zero. Subtotal rows are filtered
             ' the same way.
-            tAtBal = SelectRecord("select * from AcctBalALLTemp  where begdebal+begcrbal+debal+crbal+ytddebal+ytdcrbal+enddebal+endcrbal<>0 order by uid,fyear,period,accountid").Tables(0)
+            tAtBal = SelectRecord("select * from AcctBalALLTemp  where (begdebal<>0 or begcrbal<>0 or debal<>0 or crbal<>0 or ytddebal<>0 or ytdcrbal<>0 or enddebal<>0 or endcrbal<>0) order by uid,fyear,period,accountid").Tables(0)
 
             If Not tAtBal Is Nothing Then
                 AcctCounts = tAtBal.Rows.Count
@@ -844,6 +847,7 @@ Public Class frmMAcctBal : Inherits frmCommon
     End Sub
 
     Private Sub frmAcctBal_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
+        RemoveHandler gMainform.MenuItems.Click, AddressOf MenuItem_Click
         gMainform.ChangeMenuState(MenuState.MainFormActive)
         'Delete AcctBalTemp
         If (Not ExecuteAccess("delete from AcctBalALLTemp", True)) Then
@@ -1051,9 +1055,8 @@ Public Class frmMAcctBal : Inherits frmCommon
             Exit Sub
         End If
         '屏蔽拖动标题栏移动窗体
-        Const WM_MOVE As Integer = &H3
         Const SC_DRAGMOVE As Integer = &HF012
-        If msg.Msg = WM_MOVE AndAlso CInt(msg.WParam) = SC_DRAGMOVE Then
+        If msg.Msg = WM_SYSCOMMAND AndAlso CInt(msg.WParam) = SC_DRAGMOVE Then
             Exit Sub
         End If
         MyBase.WndProc(msg)
