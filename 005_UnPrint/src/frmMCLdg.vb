@@ -110,6 +110,14 @@ Public Class frmMCLdg
         End If
         Call UPDATEMCLFDC()
         Call GetLedgerTitle()
+        If mFAcctID = String.Empty Then
+            ColsCount_D = 0
+            ColsCount_C = 0
+            ColsCount = 0
+            MclCounts = 0
+            MCLdg.Face.Rows = 2
+            Exit Sub
+        End If
         Call InitLdgColWidth()
         Call RefreshLedger()
         Call SetLdgColMerged()
@@ -259,6 +267,7 @@ Public Class frmMCLdg
     ''' </summary>
     Private Sub MenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
         If gMainform.ISActiveChild(Me) = False Then Exit Sub
+        If thMcl IsNot Nothing AndAlso thMcl.IsAlive Then Exit Sub
 
         Dim udMnu As UMenuItem = sender
         Try
@@ -334,8 +343,14 @@ Public Class frmMCLdg
                 g_DataV.mYear = g_DataV.mdtDate.Year
                 FEndBal = VIsDBNulls(tRow.Item("FEndBal"), 1)
                 tRow = Nothing
-                mDebitTotal = tMCls.Compute("sum(DebitTotal)", "period='" & g_DataV.mPeriod & "'")
-                mCreditTotal = tMCls.Compute("sum(CreditTotal)", "period='" & g_DataV.mPeriod & "'")
+                mDebitTotal = 0
+                mCreditTotal = 0
+                For Each pRow As DataRow In tMCls.Rows
+                    If VIsDBNulls(pRow.Item("period"), 1) = g_DataV.mPeriod AndAlso CDate(VIsDBNulls(pRow.Item("dtdate"), 0)).Year = g_DataV.mYear Then
+                        mDebitTotal = mDebitTotal + VIsDBNulls(pRow.Item("DebitTotal"), 1)
+                        mCreditTotal = mCreditTotal + VIsDBNulls(pRow.Item("CreditTotal"), 1)
+                    End If
+                Next
             End If
             Return True
         Catch ex As System.Exception
@@ -1724,7 +1739,7 @@ Public Class frmMCLdg
                         strEndSum = ""
                         ' Rows after uid 1 with this period number. The period's own summary rows
                         ' are inserted only after this read.
-                        tSum = SelectRecord("select * from GLMclData where UID>1 and Period=" & vchPeriod).Tables(0)
+                        tSum = SelectRecord("select * from GLMclData where UID>1 and Period=" & vchPeriod & " and Year(dtdate)=" & vchYear).Tables(0)
                         If tSum Is Nothing Then
                             Exit For
                         End If
@@ -1887,6 +1902,8 @@ Public Class frmMCLdg
             Call UnPrint.WriteErrorLogs(ex.ToString())
             IsLoadMCldg = True
             Call UnPrint.MsgShow(ex, "24008", "生成多栏账失败。", "")
+        Finally
+            IsLoadMCldg = True
         End Try
     End Sub
 
@@ -1895,6 +1912,7 @@ Public Class frmMCLdg
     ''' </summary>
     Private Sub frmMCLdg_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
         Call gMainform.ChangeMenuState(MenuState.MainFormActive)
+        RemoveHandler gMainform.MenuItems.Click, AddressOf MenuItem_Click
         Call ExecuteAccess("delete from GLMclData", True)
     End Sub
 
