@@ -49,8 +49,11 @@ Partial Public Class frmMain
         Try
             MenuItems = New MenuItemArray
             icName = String.Empty
-            If dtSoftVer Is Nothing OrElse dtSoftVer.Rows.Count = 0 Then GoTo hasNoMenu
-            iDRV = GetdrIni("gSoftMI")
+            If dtSoftVer Is Nothing OrElse dtSoftVer.Rows.Count = 0 Then
+                iDRV = Nothing
+            Else
+                iDRV = GetdrIni("gSoftMI")
+            End If
             sOldName = ""
             sName = ""
             With MenuItems
@@ -79,7 +82,7 @@ Partial Public Class frmMain
                 .Add("ClearConnInfo", "清除数据库连接信息(&D)")
                 .Add("ExitSystem", "退出系统(&E)")
             End With
-            If dtSoftInfo Is Nothing OrElse dtSoftInfo.Rows.Count = 0 Then GoTo hasNoMenu
+            If dtSoftInfo Is Nothing OrElse dtSoftInfo.Rows.Count = 0 OrElse dtSoftVer Is Nothing Then GoTo hasNoMenu
 
             sNewName = ""
             sVName = ""
@@ -975,6 +978,7 @@ hasNoMenu:
 
     Private Sub ClearConnInfo()
         Dim iFDs As DataSet
+        Dim bDecrypted As Boolean = False
         Dim iFRs() As DataRow, iFRs2() As DataRow, sUserName As String
         Dim dtDB As DataTable, dtDBD As DataTable
         Dim newRow As DataRow
@@ -984,6 +988,7 @@ hasNoMenu:
             ModSysAcc.Crypt = New Encrypto("Rijndael")
             ModSysAcc.Crypt.SourceFileName = FInfoPath
             ModSysAcc.Crypt.DecryptFile(InfoKeys)
+            bDecrypted = True
             iFDs.ReadXml(FInfoPath, XmlReadMode.ReadSchema)
             dtDB = iFDs.Tables("SQLServerIni")
             dtDBD = iFDs.Tables("OraIni")
@@ -1024,9 +1029,13 @@ hasNoMenu:
             iFDs.AcceptChanges()
             iFDs.WriteXml(FInfoPath, XmlWriteMode.WriteSchema)
             ModSysAcc.Crypt.EncryptFile(InfoKeys)
+            bDecrypted = False
             If Not iFDs Is Nothing Then iFDs = Nothing
         Catch ex As Exception
             PubModel.WriteErrorLogs(ex.ToString)
+            Throw
+        Finally
+            If bDecrypted Then ModSysAcc.Crypt.EncryptFile(InfoKeys)
         End Try
     End Sub
 
@@ -1035,12 +1044,14 @@ hasNoMenu:
         Dim iFRs() As DataRow, iFRs2() As DataRow, sUserName As String
         Dim dtDB As DataTable, dtDBD As DataTable
         Dim newRow As DataRow
+        Dim bDecrypted As Boolean = False
         Try
             If Not File.Exists(FConnPath) Then Exit Sub
             iFDs = New DataSet
             ModSysAcc.Crypt = New Encrypto("Rijndael")
             ModSysAcc.Crypt.SourceFileName = FConnPath
             ModSysAcc.Crypt.DecryptFile(ConnKeys)
+            bDecrypted = True
             iFDs.ReadXml(FConnPath, XmlReadMode.ReadSchema)
             dtDB = iFDs.Tables("SQLServerIni")
             dtDBD = iFDs.Tables("OraIni")
@@ -1081,9 +1092,13 @@ hasNoMenu:
             iFDs.AcceptChanges()
             iFDs.WriteXml(FConnPath, XmlWriteMode.WriteSchema)
             ModSysAcc.Crypt.EncryptFile(ConnKeys)
+            bDecrypted = False
             If Not iFDs Is Nothing Then iFDs = Nothing
         Catch ex As Exception
             PubModel.WriteErrorLogs(ex.ToString)
+            Throw
+        Finally
+            If bDecrypted Then ModSysAcc.Crypt.EncryptFile(ConnKeys)
         End Try
     End Sub
 
@@ -1092,12 +1107,14 @@ hasNoMenu:
         Dim iFRs2() As DataRow, sUserName As String
         Dim dtDB As DataTable
         Dim newRow As DataRow
+        Dim bDecrypted As Boolean = False
         Try
             If Not File.Exists(FSIniPath) Then Exit Sub
             iFDs = New DataSet
             ModSysAcc.Crypt = New Encrypto("Rijndael")
             ModSysAcc.Crypt.SourceFileName = FSIniPath
             ModSysAcc.Crypt.DecryptFile(SIniKeys)
+            bDecrypted = True
             iFDs.ReadXml(FSIniPath, XmlReadMode.ReadSchema)
             dtDB = iFDs.Tables("SQLConfig")
             If dtDB Is Nothing Then Exit Sub
@@ -1130,9 +1147,13 @@ hasNoMenu:
             iFDs.AcceptChanges()
             iFDs.WriteXml(FSIniPath, XmlWriteMode.WriteSchema)
             ModSysAcc.Crypt.EncryptFile(SIniKeys)
+            bDecrypted = False
             If Not iFDs Is Nothing Then iFDs = Nothing
         Catch ex As Exception
             PubModel.WriteErrorLogs(ex.ToString)
+            Throw
+        Finally
+            If bDecrypted Then ModSysAcc.Crypt.EncryptFile(SIniKeys)
         End Try
     End Sub
 
@@ -1158,6 +1179,7 @@ hasNoMenu:
                             mRS = Registry.LocalMachine.OpenSubKey("SOFTWARE" & "\Kingdee\" & sKeys(h), False)
                             If Not mRS Is Nothing Then
                                 sAPath = mRS.GetValue("Path").ToString
+                                mRS.Close()
                                 Exit For
                             End If
                         Next h
@@ -1482,6 +1504,7 @@ hasNoMenu:
             imgBK = Image.FromFile(PubModel.AppPath & "main.dll")
 
             g.DrawImage(imgBK, bmp.Width - imgBK.Width - 15, bmp.Height - imgBK.Height - 84, imgBK.Width, imgBK.Height)
+            imgBK.Dispose()
             g.Dispose()
             Me.BackgroundImage = bmp
         Catch ex As Exception
