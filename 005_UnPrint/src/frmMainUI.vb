@@ -50,7 +50,7 @@ Public Class frmMainUI
 
     ''' <summary>
     ''' Runs on every activation, so the scheme prompt is guarded by _FBool. Exceptions here are
-    ''' swallowed with no log or message.
+    ''' written to the error log.
     ''' </summary>
     Private Sub frmMainUI_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         Try
@@ -64,7 +64,9 @@ Public Class frmMainUI
                 If ReadIni("FSetSchemeName", "") = "" Then Exit Sub
                 Dim FSet As FrmSelScheme
                 FSet = New FrmSelScheme
-                If FSet.ShowDialog = Windows.Forms.DialogResult.Cancel Then
+                Dim FResult As DialogResult = FSet.ShowDialog
+                FSet.Dispose()
+                If FResult = Windows.Forms.DialogResult.Cancel Then
                     _FBool = False
                     Exit Sub
                 End If
@@ -93,13 +95,12 @@ Public Class frmMainUI
                             If value <> "" Then
                                 ' Field order is 0 = g_SoftNameID, 1 = g_SoftTag, 2 = g_SoftName,
                                 ' 3 = connection, as in "id|tag|name|conn". A value with fewer
-                                ' than four fields throws, and the Catch below ends the loop
-                                ' silently.
+                                ' than four fields is skipped.
                                 FList = value.Split("|")
                                 ' The loop does not stop at a match. Every matching row opens the
                                 ' database form again, and the last match's values are the ones
                                 ' kept.
-                                If FList(3) = svrConn Then
+                                If FList.Length > 3 AndAlso FList(3) = svrConn Then
 
                                     g_SoftTag = FList(1)
                                     g_SoftNameID = FList(0)
@@ -113,6 +114,7 @@ Public Class frmMainUI
                 End If
             End If
         Catch ex As Exception
+            WriteErrorLogs(ex.ToString)
         End Try
     End Sub
 
@@ -171,6 +173,7 @@ Public Class frmMainUI
                     Me.labNotes.Text = "软件版本"
                     Me.NoteType.Visible = True
                     Me.NoteSelect.Visible = True
+                    LoadUpDown()
 
                 Case "Voucher" '凭证查询
                     FCommonSysF("凭证查询")
@@ -384,10 +387,9 @@ Public Class frmMainUI
             With SplitLeft
                 .Name = "SplitLeft"
                 .Location = New Point(MiddleLeft.Width, MiddleLeft.Top)
+                ReDrawImage(SplitLeft)
                 .Height = Me.Height - .Top
                 .SizeMode = PictureBoxSizeMode.StretchImage
-
-                ReDrawImage(SplitLeft)
             End With
 
             MiddleMiddle = New PictureBox
@@ -597,7 +599,9 @@ Public Class frmMainUI
                 '没有加载过，则加入到控件组
                 Me.Controls.Add(aPictureBox)
             End If
+            Dim OldImage As Image = aPictureBox.Image
             aPictureBox.Image = NewImage
+            If Not OldImage Is Nothing Then OldImage.Dispose()
             If Not aPictureBox.Image Is Nothing Then aPictureBox.Size = aPictureBox.Image.Size
         Catch ex As System.Exception
             WriteErrorLogs(ex.ToString)
