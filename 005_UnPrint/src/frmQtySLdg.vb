@@ -748,7 +748,7 @@ Public Class frmQtySLdg
                 Acctblnl = False
                 RefreshLedgerData(childNode.Tag)
                 SetLdgFormat()
-                Exit Function
+                Return True
             ElseIf QAcctCount > 1 Then
                 Me.TreeView.BeginUpdate()
                 Me.TreeView.Nodes.Clear()
@@ -808,7 +808,7 @@ Public Class frmQtySLdg
                     QtyNotePrint.ShowNext = False
                     QtyNotePrint.ShowLast = False
                 End If
-            ElseIf mActiveAcctRow = QAcctCount Then
+            ElseIf mActiveAcctRow = QAcctCount - 1 Then
                 gMainform.MenuItems.Item("First").Enabled = True
                 gMainform.MenuItems.Item("Pre").Enabled = True
                 gMainform.MenuItems.Item("Next").Enabled = False
@@ -1087,6 +1087,7 @@ Public Class frmQtySLdg
 
     Private Sub frmQtySLdg_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
         gMainform.ChangeMenuState(MenuState.MainFormActive)
+        RemoveHandler gMainform.MenuItems.Click, AddressOf MenuItem_Click
         ' Clears this form's rows from QtyBalTemp on close.
         ExecuteAccess("delete from QtyBalTemp", True)
     End Sub
