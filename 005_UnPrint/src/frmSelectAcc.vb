@@ -26,6 +26,7 @@ Public Class frmSelectAcc
         Dim TreeItem As TreeView
         Dim Node As TreeNode
         Dim strnAccName As String
+        Dim intGrp As Integer
 
         Try
             ' One tab is made for each distinct first character of groupID.
@@ -34,12 +35,13 @@ Public Class frmSelectAcc
 
             If rsTMP Is Nothing Then Exit Sub
 
-            ' Tab i takes the i-th name in this list, by the row order of the group query.
+            ' Group code n takes the n-th name in this list; other codes show the code itself.
             Groups = "资产:负债:权益:成本:损益:共同:表外"
             keys = Groups.Split(":")
 
             If rsTMP.Rows.Count = 0 Then Exit Sub
             For i = 0 To rsTMP.Rows.Count - 1
+                intGrp = CInt(Val(CStr(VIsDBNulls(rsTMP.Rows(i)("GrpID"), 1))))
                 TreeItem = New TreeView
                 KeyItem = New TabPage
                 ' Only level 1 subjects of this group become roots. Quotes are doubled before the
@@ -56,10 +58,14 @@ Public Class frmSelectAcc
                         Node.Tag = Trim(VIsDBNulls(rs.Rows(j)("NumberID"), 0))
                         TreeItem.Nodes.Add(Node)
                         '创建子节点
-                        Call TreeAcctLoading(i + 1, Node, 2)
+                        Call TreeAcctLoading(intGrp, Node, 2)
                     Next
                 End If
-                KeyItem.Text = keys(i).ToString
+                If intGrp >= 1 AndAlso intGrp <= keys.Length Then
+                    KeyItem.Text = keys(intGrp - 1).ToString
+                Else
+                    KeyItem.Text = CStr(VIsDBNulls(rsTMP.Rows(i)("GrpID"), 1))
+                End If
                 AddHandler TreeItem.AfterSelect, AddressOf Tree_AfterSelect
                 AddHandler TreeItem.DoubleClick, AddressOf tree_DoubleClick
                 TreeItem.Dock = DockStyle.Fill
