@@ -144,11 +144,15 @@ Public Class frmStart
             ElseIf str = "Canceldown" Then
                 bm = New Bitmap(thisExe.GetManifestResourceStream(s & ".buttonCancel3.jpg"))
             End If
+            Dim oldImage As Image
             If whichButton = "btnOK" Then
+                oldImage = Me.btnOK.Image
                 Me.btnOK.Image = bm
             Else
+                oldImage = Me.btnCancel.Image
                 Me.btnCancel.Image = bm
             End If
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         Catch ex As Exception
             PubModel.WriteErrorLogs(ex.ToString)
         End Try
