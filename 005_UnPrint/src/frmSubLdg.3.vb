@@ -35,9 +35,12 @@ Partial Public Class frmSubLdg
                     ' The flag is True only while this one preview call runs. Any code that reads
                     ' it during printing sees continuous mode only for this call.
                     ChkNotePrintViewNext = True
-                    Me.SubNotePrint.ButtonClick(NotePrint.MenuValue.PrintView)
-                    ChkNotePrintViewNext = False
-                    Me.Cursor = System.Windows.Forms.Cursors.Default
+                    Try
+                        Me.SubNotePrint.ButtonClick(NotePrint.MenuValue.PrintView)
+                    Finally
+                        ChkNotePrintViewNext = False
+                        Me.Cursor = System.Windows.Forms.Cursors.Default
+                    End Try
                     Return
 
                 Case "Filter"
@@ -143,11 +146,11 @@ Partial Public Class frmSubLdg
                 mszText = Utility.g_DataV.mCredit
             Case "DebitFor"
                 mszText = Utility.g_DataV.mDebit
-                ' If the base debit is zero, the amount in the other currency is printed instead.
-                If Utility.g_DataV.mDebit = 0 Then mszText = Utility.g_DataV.mAmountFor
+                ' If the base debit is not zero, the amount in the other currency is printed instead.
+                If Utility.g_DataV.mDebit <> 0 Then mszText = Utility.g_DataV.mAmountFor
             Case "CreditFor"
                 mszText = Utility.g_DataV.mCredit
-                If Utility.g_DataV.mCredit = 0 Then mszText = Utility.g_DataV.mAmountFor
+                If Utility.g_DataV.mCredit <> 0 Then mszText = Utility.g_DataV.mAmountFor
         End Select
         ' When money display is off, balances print as 0 and the direction is left blank.
         If SlFilterTemp.schkDisplayMoney Then
