@@ -167,6 +167,7 @@ Partial Public Class frmSubLdg
         ' compared as YYYY-mm-dd text.
         Dim txt As String = Trim(Subldg.Cell(Subldg.Sel.Row, 2).Text)
         If txt = "" Then Exit Sub
+        If txt.Split("-"c).Length < 2 Then Exit Sub
 
         mfrm = getLdgForm(eNoteType.Voucher, "")
         If mfrm.Visible Then
