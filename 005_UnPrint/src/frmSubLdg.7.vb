@@ -381,7 +381,7 @@ Partial Public Class frmSubLdg
                     SubNotePrint.ShowNext = False
                     SubNotePrint.ShowLast = False
                 End If
-            ElseIf mActiveAcctRow = SubAcctCount Then 
+            ElseIf mActiveAcctRow = SubAcctCount - 1 Then 
                 gMainform.MenuItems("First").Enabled = True
                 gMainform.MenuItems("Pre").Enabled = True
                 gMainform.MenuItems("Next").Enabled = False
