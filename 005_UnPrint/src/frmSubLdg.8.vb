@@ -371,6 +371,7 @@ Partial Public Class frmSubLdg
             _IsSubLdg = True
         Catch ex As Exception
             _IsSubLdg = False
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, MyBaseName)
         End Try
     End Sub
 End Class
