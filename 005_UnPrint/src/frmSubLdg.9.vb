@@ -243,6 +243,7 @@ End Sub
 
 Private Sub frmSubLdg_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
     gMainform.ChangeMenuState(MenuState.MainFormActive)
+    RemoveHandler gMainform.MenuItems.Click, AddressOf MenuItem_Click
     ' There is no WHERE clause, so every row of AcctSubTemp is deleted, not only the rows from
     ' this window.
     ExecuteAccess("delete from AcctSubTemp", True)
@@ -258,6 +259,7 @@ Protected Overrides Sub WndProc(ByRef msg As Message)
     ' sends WM_CLOSE directly and still closes the window.
     If (msg.Msg = &H112) Then ' WM_SYSCOMMAND
         If (msg.WParam.ToInt32 = &HF060) Then Exit Sub
+        If msg.WParam.ToInt32() = &HF012 Then Exit Sub
     ElseIf (msg.Msg = &HA3) Then ' WM_NCLBUTTONDBLCLK
         Exit Sub
     ElseIf (msg.Msg = &H3) Then ' WM_MOVE
