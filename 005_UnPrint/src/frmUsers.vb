@@ -117,11 +117,12 @@ Public Class frmUsers
                             End If
                         End If
                     End If
-                    ' Both confirm controls are visible only in password mode. There the old
-                    ' password must match the stored one and the new one (txtPW) its repeat. In
-                    ' add mode the two password boxes must match.
+                    ' Both confirm controls are visible only in password mode. There the login
+                    ' password must match the logged-in user's stored one and the new one (txtPW)
+                    ' its repeat. In add mode the two password boxes must match.
                     If txtRePW.Visible And labRePw.Visible Then
-                        If txtPassWord.Text <> GetUsers() Then
+                        rws = mdt.Select("FKeyName='" + Replace(mUsers, "'", "''") + "'")
+                        If txtPassWord.Text <> If(rws.Length > 0, Decrypt(CStr(rws(0)("FKeyValue")), UsPwdKeys), "") Then
                             Alert("登录密码不对。")
                             txtPassWord.Focus()
                             txtPassWord.SelectAll()
