@@ -308,6 +308,7 @@ Public Class frmldgVoucher
     ''' Only OK reloads. Row 2 is the first data row under the header.
     ''' </summary>
     Private Sub VoucherFilter()
+        If thVchLdg IsNot Nothing AndAlso thVchLdg.IsAlive Then Exit Sub
         If VchFilterTemp.ShowDialog = Windows.Forms.DialogResult.OK Then
             Call LoadVoucherLedger(strMonth)
             VchLdg.Sel.Row = 2
@@ -348,6 +349,10 @@ Public Class frmldgVoucher
 
     Private Sub frmldgVoucher_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Call gMainform.VoucherPeriod_Prop(Period_Prop.m_Checked)
+    End Sub
+
+    Private Sub frmldgVoucher_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler gMainform.MenuItems.Click, AddressOf MenuItem_Click
     End Sub
 
     ''' <summary>
@@ -515,8 +520,8 @@ Public Class frmldgVoucher
             NotePrint1.Enabled = False
             VchLdg.Enabled = False
             Cursor = Cursors.WaitCursor
-            ' Turning off the cross-thread check lets the worker set VchLdg.Face.Rows,
-            ' NotePrint1.MSG1 and the menu check marks directly.
+            ' The worker sets VchLdg.Face.Rows, NotePrint1.MSG1 and the menu check marks
+            ' through Invoke on this thread.
             CheckForIllegalCrossThreadCalls = False
             thVchLdg = New System.Threading.Thread(AddressOf RefreshLedger)
             thVchLdg.Start()
@@ -625,34 +630,54 @@ Public Class frmldgVoucher
             End If
             '默认按日期排序
 
-            MI_DateNum.Checked = False
-            ' LoadVoucherLedger rebuilds the date/voucher-type tree right after this, so that menu
-            ' item is marked as the current order.
-            MI_DateName.Checked = True
-            MI_NameNum.Checked = False
-
-            VchCount = 0
-            VchID = 0
-            NotePrint1.MSG1 = ""
-
-            VchLdg.Face.Rows = 1
-
-            If Not tVch Is Nothing Then
-                VchCount = tVch.Rows.Count
-                ' With no entries the method returns before VchID and MSG1 are set. VchID stays 0,
-                ' which blocks double-click preview and makes record counts a single zero.
-                If VchCount = 0 Then Exit Sub
-                ' The extra row is the header row drawn at FillRow row 1.
-                VchLdg.Face.Rows = VchCount + 1
-            End If
-            If Not rsVouch Is Nothing Then
-                VchID = rsVouch.Tables(0).Rows.Count
-            End If
-            NotePrint1.MSG1 = "凭证张数：" & VchID
+            Me.Invoke(New MethodInvoker(AddressOf ShowLedgerState))
         Catch ex As Exception
             Call WriteErrorLogs(ex.ToString)
             CheckErrorInfo = False
+            tVch = Nothing
+            rsVouch = Nothing
+            dts = Nothing
+            dtDt = Nothing
+            dtGNa = Nothing
+            dtGNum = Nothing
+            dtGrNa = Nothing
+            dtGrNaNum = Nothing
+            VchCount = 0
+            VchID = 0
+            Me.Invoke(New Action(Of Exception)(AddressOf ShowLedgerError), ex)
         End Try
+    End Sub
+
+    Private Sub ShowLedgerState()
+        MI_DateNum.Checked = False
+        ' LoadVoucherLedger rebuilds the date/voucher-type tree right after this, so that menu
+        ' item is marked as the current order.
+        MI_DateName.Checked = True
+        MI_NameNum.Checked = False
+
+        VchCount = 0
+        VchID = 0
+        NotePrint1.MSG1 = ""
+
+        VchLdg.Face.Rows = 1
+
+        If Not tVch Is Nothing Then
+            VchCount = tVch.Rows.Count
+            ' With no entries the method returns before VchID and MSG1 are set. VchID stays 0,
+            ' which blocks double-click preview and makes record counts a single zero.
+            If VchCount = 0 Then Exit Sub
+            ' The extra row is the header row drawn at FillRow row 1.
+            VchLdg.Face.Rows = VchCount + 1
+        End If
+        If Not rsVouch Is Nothing Then
+            VchID = rsVouch.Tables(0).Rows.Count
+        End If
+        NotePrint1.MSG1 = "凭证张数：" & VchID
+    End Sub
+
+    Private Sub ShowLedgerError(ByVal ex As Exception)
+        VchLdg.Face.Rows = 1
+        MsgShow(ex, "23005", "读取数据失败。", "")
     End Sub
     ''' <summary>
     ''' Fills the shared g_DataV that the print callbacks also use, so each caller reloads it before
@@ -954,8 +979,9 @@ Public Class frmldgVoucher
             If ChkDblLedgerPrintView Then
                 GetOneVoucherEntry(nEntryNo - 1)
             Else
-                If Not tVch2 Is Nothing Then GetVoucherEntry(tVch2, nEntryNo - 1, nRecordNo - 1)
-                If IsChkNodes Then
+                If Not tVch2 Is Nothing Then
+                    GetVoucherEntry(tVch2, nEntryNo - 1, nRecordNo - 1)
+                ElseIf IsChkNodes Then
                     If Not tVch Is Nothing Then GetVoucherEntry(tVch, nEntryNo - 1, nRecordNo - 1)
                 End If
             End If
@@ -1026,7 +1052,7 @@ Public Class frmldgVoucher
                     ' level, so "A_B_C" gives "A_C".
                     arrA = g_DataV.mFullName.Split("_")
                     szText = g_DataV.mFullName
-                    If arrA.Length > 0 Then szText = arrA(0).ToString & "_" & arrA(arrA.Length - 1).ToString
+                    If arrA.Length > 1 Then szText = arrA(0).ToString & "_" & arrA(arrA.Length - 1).ToString
                 Case "GenAcct"
                     szText = StrmAcctFullName()
                     If getAcctLevenl(g_DataV.mAcctID) > 1 Then
@@ -1344,6 +1370,8 @@ Public Class frmldgVoucher
 
         Catch ex As Exception
             Call WriteErrorLogs(ex.ToString)
+            IsChkNodes = False
+            MsgShow(ex, "23013", "套打请求数据出错。", "")
         End Try
     End Sub
 #End Region
