@@ -1,6 +1,8 @@
 Module mdlDesign
     Dim frmDesign As DesignForm
 
+    Dim mNotePrint As NotePrint
+
     Dim mDesignConnection As OleDb.OleDbConnection
 
     Dim mdtNDFFiles As DataTable
@@ -44,6 +46,10 @@ Module mdlDesign
             frmDesign.Show()
             ' The id is read from the filtered view row. It is the FileID looked up just above.
             frmDesign.DesignFile(filename, dfv(0)("FFileID"))
+            If mNotePrint IsNot Nothing Then
+                RemoveHandler frmDesign.SaveNDF, AddressOf mNotePrint.RefreshNDF
+            End If
+            mNotePrint = ctlNotePrint
             If ctlNotePrint IsNot Nothing Then
                 AddHandler frmDesign.SaveNDF, AddressOf ctlNotePrint.RefreshNDF
             End If
