@@ -311,7 +311,7 @@ Module mdlExcel
                                                         Case "Debit"
                                                             sSql = sSql & "" & GLApp.gFormat(GLApp.VIsDBNulls(_dt.Rows(i).Item("YTDDebit"), 1)) & ","
                                                         Case "Credit"
-                                                            sSql = sSql & "'" & GLApp.gFormat(GLApp.VIsDBNulls(_dt.Rows(i).Item("YTDCredit"), 1)) & "',"
+                                                            sSql = sSql & "" & GLApp.gFormat(GLApp.VIsDBNulls(_dt.Rows(i).Item("YTDCredit"), 1)) & ","
                                                         Case "Explanation"
                                                             sSql = sSql & "'   本 年 累 计',"
                                                         Case "DC"
@@ -515,7 +515,7 @@ Module mdlExcel
                                                 Case "AccountID2"
                                                     sSql = sSql & "'" & g_DataV.mAcctID2 & " " & GLApp.GetAccountFullName(g_DataV.mAcctID2) & "',"
                                                 Case "Explanation"
-                                                    sSql = sSql & "'" & g_DataV.mExp & "',"
+                                                    sSql = sSql & "'" & CheckSQL(g_DataV.mExp) & "',"
                                                 Case "DebitTotal"
                                                     ' Row 0 always writes 0. Summary rows write the
                                                     ' totals stored above from their own label match,
@@ -571,7 +571,7 @@ Module mdlExcel
                                                 Case "ExchangeRate"
                                                     sSql = sSql & "'" & g_DataV.mExchangeRate & "',"
                                                 Case "Explanation"
-                                                    sSql = sSql & "'" & g_DataV.mExp & "',"
+                                                    sSql = sSql & "'" & CheckSQL(g_DataV.mExp) & "',"
                                                 ' In this mode the DebitTotal key fills the 原币借方
                                                 ' column and Debitfor fills the 本位币借方 column; credit
                                                 ' works the same way. A detail row writes AmountFor
@@ -817,7 +817,7 @@ Module mdlExcel
                                                 If i = 0 Then
                                                     sSql = sSql & "'   期 初 余 额',"
                                                 Else
-                                                    sSql = sSql & "'" & g_DataV.mExp & "',"
+                                                    sSql = sSql & "'" & CheckSQL(g_DataV.mExp) & "',"
                                                 End If
                                             Case "DeQty"
                                                 ' Summary rows take quantity totals from GLApp. A
@@ -992,7 +992,7 @@ Module mdlExcel
                                                 Case "AmountFor"
                                                     sSql = sSql & "" & g_DataV.mAmountFor & ","
                                                 Case "Explanation"
-                                                    sSql = sSql & "'" & g_DataV.mExp & "',"
+                                                    sSql = sSql & "'" & CheckSQL(g_DataV.mExp) & "',"
                                                 Case "DebitTotal"
                                                     If i = 0 Then
                                                         sSql = sSql & "0,"
@@ -1079,7 +1079,7 @@ Module mdlExcel
                                                 Case "AccountID2"
                                                     sSql = sSql & "'" & g_DataV.mAcctID2 & " " & GLApp.GetAccountFullName(g_DataV.mAcctID2) & "',"
                                                 Case "Explanation"
-                                                    sSql = sSql & "'" & g_DataV.mExp & "',"
+                                                    sSql = sSql & "'" & CheckSQL(g_DataV.mExp) & "',"
                                                 Case "SettleType"
                                                     sSql = sSql & "'" & g_DataV.mSettleType & "',"
                                                 Case "SettleNo"
@@ -1163,7 +1163,7 @@ Module mdlExcel
                                             Case "groupnamenumber"
                                                 sSql = sSql & "'" & GetGroupNameNumber() & "',"
                                             Case "Explanation"
-                                                sSql = sSql & "'" & g_DataV.mExp & "',"
+                                                sSql = sSql & "'" & CheckSQL(g_DataV.mExp) & "',"
                                             Case "DebitTotal"
                                                 ' Row 0 writes 0. Period-total rows write the period
                                                 ' sum. Year-to-date rows write the larger of the
