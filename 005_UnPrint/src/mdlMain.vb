@@ -86,6 +86,7 @@ Module mdlMain
         Dim dbtableTpath As String, dbtempIniTpaht As String
         Dim Decrypt1Keys As String, Decrypt2Keys As String
         Dim dtUsers As DataTable
+        Dim pendingKeys As String = Nothing
 
         Try
             dbtableTpath = AppPath() & "UNSysVer.config"
@@ -109,6 +110,7 @@ Module mdlMain
                 ' Each file is decrypted in place and read, then encrypted again with the same key
                 ' before the next file is handled.
                 Crypt.DecryptFile(Decrypt1Keys)
+                pendingKeys = Decrypt1Keys
                 usersetds.ReadXml(dbtableTpath, XmlReadMode.ReadSchema)
 
                 dtSoftInfo = usersetds.Tables("Softxl")
@@ -119,15 +121,19 @@ Module mdlMain
                 If dtSoftInfo.Rows.Count = 0 Or dtSoftVer.Rows.Count = 0 Or dtSoftSql.Rows.Count = 0 Then
                 Else
                     Crypt.EncryptFile(Decrypt1Keys)
+                    pendingKeys = Nothing
                     Crypt.SourceFileName = FInfoPath
                     Crypt.DecryptFile(InfoKeys)
+                    pendingKeys = InfoKeys
                     rsUs.ReadXml(FInfoPath, XmlReadMode.ReadSchema)
                     dtUsers = rsUs.Tables("Users")
                     If dtUsers.Rows.Count = 0 Then
                     Else
                         Crypt.EncryptFile(InfoKeys)
+                        pendingKeys = Nothing
                         Crypt.SourceFileName = dbtempIniTpaht
                         Crypt.DecryptFile(Decrypt2Keys)
+                        pendingKeys = Decrypt2Keys
                         dbTempIní.ReadXml(dbtempIniTpaht, XmlReadMode.ReadSchema)
                         dtDBTemp = dbTempIní.Tables("DBTempIni")
                         dtAcctInfo = dbTempIní.Tables("AccInfoSQL")
@@ -135,6 +141,7 @@ Module mdlMain
                         If dtDBTemp.Rows.Count = 0 Or dtAcctInfo.Rows.Count = 0 Or dtUpDBSql.Rows.Count = 0 Then
                         Else
                             Crypt.EncryptFile(Decrypt2Keys)
+                            pendingKeys = Nothing
                             ' This is the only path that reports success. Every other path leaves
                             ' blnCheckFiles False.
                             blnCheckFiles = True
@@ -152,6 +159,12 @@ Module mdlMain
             blnCheckFiles = False
             MsgShow(ex, "17001", "应用程序出错。", "")
         Finally
+            If pendingKeys IsNot Nothing Then
+                Try
+                    Crypt.EncryptFile(pendingKeys)
+                Catch
+                End Try
+            End If
             usersetds = Nothing
             dbTempIní = Nothing
         End Try
@@ -163,7 +176,7 @@ Module mdlMain
         ' A process with the same name but a different Id may count as a running copy.
         For Each i As Process In processes
             If i.Id <> current.Id Then
-                If System.Reflection.Assembly.GetExecutingAssembly().Location.Replace("/", "\") = current.MainModule.FileName Then
+                If System.Reflection.Assembly.GetExecutingAssembly().Location.Replace("/", "\") = i.MainModule.FileName Then
                     Return True
                 End If
             End If
