@@ -360,9 +360,9 @@ Module mdlPrintFun
 				End If
 			Next
 		End If
-		' Two-digit numbers starting with 1 drop their leading digit, so 15 gives 十五. 115 is not
-		' shortened.
-		If NumPart = 2 And Left(NumberAll, 1) = "1" Then
+		' Outside simple mode, two-digit numbers starting with 1 drop their leading digit, so 15
+		' gives 十五. 115 is not shortened.
+		If NumPart = 2 And Left(NumberAll, 1) = "1" And nMode <> cnNumberType.cnNumberSimple Then
 			NumberPosition = Mid(NumberPosition, 2)
 		End If
 		If NumberJiao <> "" Then
