@@ -34,8 +34,8 @@ Public Class sCLLeg
 
 #Region "跳转至财务帐"
     Private Sub FBankJnl_ConfigSelect() Handles FBankJnl.ConfigSelect
-        ' Any exception here, including a failed cast, is dropped without logging, unlike in the
-        ' Load handler.
+        ' Any exception here, including a failed cast, is logged as in the Load handler and
+        ' shown to the user.
         Try
             ' A visible ledger is only brought forward. A hidden one first asks for filter
             ' conditions, and cancelling leaves it hidden.
@@ -53,6 +53,8 @@ Public Class sCLLeg
                 End If
             End If
         Catch ex As Exception
+            WriteErrorLogs(ex.ToString())
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -75,6 +77,8 @@ Public Class sCLLeg
                 End If
             End If
         Catch ex As Exception
+            WriteErrorLogs(ex.ToString())
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
