@@ -103,6 +103,7 @@ Public Class sLedger
 
 
         Catch ex As Exception
+            WriteErrorLogs(ex.ToString)
         End Try
     End Sub
     Private Sub FSubldg_ConfigSelect() Handles FSubldg.ConfigSelect
@@ -129,6 +130,7 @@ Public Class sLedger
 
 
         Catch ex As Exception
+            WriteErrorLogs(ex.ToString)
         End Try
 
     End Sub
@@ -162,6 +164,7 @@ Public Class sLedger
 
 
         Catch ex As Exception
+            WriteErrorLogs(ex.ToString)
         End Try
 
     End Sub
