@@ -322,6 +322,7 @@ Public Class frmEditJnl
         Me.Cursor = Cursors.Default
         ' Kept in the field so a later account lookup can append it to the counter account text.
         mStrDetail = FrmItem.sResultItem & " " & GetItemName(FrmItem.sResultItem)
+        FrmItem.Dispose()
         If Not FrmItem Is Nothing Then FrmItem = Nothing
         If mAcctID = ResultAccountID Then Me.txtAcct2.Text = "" : Exit Sub
         Me.txtAcct2.Text = ResultAccountID & " " & GetAccountFullName(ResultAccountID)
