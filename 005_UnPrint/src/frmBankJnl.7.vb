@@ -226,7 +226,7 @@ Partial Public Class frmBankJnl
                     Me.BJnlNPrint.ShowNext = False
                     Me.BJnlNPrint.ShowLast = False
                 End If
-            ElseIf mActiveAcctRow = CAcctCount Then
+            ElseIf mActiveAcctRow = CAcctCount - 1 Then
                 gMainform.MenuItems("First").Enabled = True
                 gMainform.MenuItems("Pre").Enabled = True
                 gMainform.MenuItems("Next").Enabled = False
