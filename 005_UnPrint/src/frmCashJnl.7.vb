@@ -201,7 +201,7 @@ Partial Public Class frmCashJnl
                     CJnlNPrint.ShowNext = False
                     CJnlNPrint.ShowLast = False
                 End If
-            ElseIf mActiveAcctRow = CAcctCount Then
+            ElseIf mActiveAcctRow = CAcctCount - 1 Then
                 gMainform.MenuItems("First").Enabled = True
                 gMainform.MenuItems("Pre").Enabled = True
                 gMainform.MenuItems("Next").Enabled = False
