@@ -194,6 +194,7 @@ Partial Public Class frmCashJnl
     Private Sub frmCashJnl_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
         ' Closing the screen returns the menu to the main-form state.
         gMainform.ChangeMenuState(MenuState.MainFormActive)
+        RemoveHandler gMainform.MenuItems.Click, AddressOf MenuItem_Click
     End Sub
 #End Region
 
