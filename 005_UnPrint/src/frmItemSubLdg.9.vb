@@ -163,6 +163,7 @@ InitLdgColWidth_Err:
     Private Sub frmItemSubLdg_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
 
         PubModel.gMainform.ChangeMenuState(MenuState.MainFormActive)
+        RemoveHandler gMainform.MenuItems.Click, AddressOf MenuItem_Click
 
         ' All temporary ledger rows are deleted on close, whichever account was shown.
         ModDTSCall.ExecuteAccess("delete from ItemSubTemp", True)
