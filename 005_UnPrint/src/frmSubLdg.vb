@@ -136,6 +136,7 @@ Partial Public Class frmSubLdg
     End Sub
 
     Private Sub SldgFilter()
+        If thSubLdg IsNot Nothing AndAlso thSubLdg.IsAlive Then Exit Sub
         ' A cancelled dialog returns before any reload, so the grid keeps its previous entries.
         If SlFilterTemp.ShowDialog <> DialogResult.OK Then Exit Sub
         LoadRefreshSubLdg()
