@@ -131,6 +131,46 @@ Public Class SetSystemJobs
     End Sub
 
     <Fact>
+    Public Sub ConnectionOfUserNamedWithApostropheIsSavedAndRead()
+        Common.g_VerID = "GL24_1" : Common.g_SoftNameID = "24"
+        Common.g_SoftName = "示例总账【SQL Server】" : Common.g_SchemeName = "（缺省方案）"
+        Dim before As String = Common.ReadIni("SelUserName", "")
+        Dim msg As String = Nothing
+        Dim answer As Action(Of Form) = Nothing
+        answer = Sub(d)
+                     If msg Is Nothing Then msg = CType(d, frmMsg).labErrorNO.Text
+                     d.Close()
+                     WhenShown(Function(m) TypeOf m Is frmMsg, answer)
+                 End Sub
+        WhenShown(Function(d) TypeOf d Is frmMsg, answer)
+        Try
+            Common.WriteIni("SelUserName", "O'Neil")
+            Common.ConnSQL.StrServ = "SRV2" : Common.ConnSQL.StrUser = "sa"
+            Common.ConnSQL.StrPassword = "pw" : Common.ConnSQL.WinOrSqlSer = True
+            Common.WriteSqlServerConnXML()
+            Common.ConnSQL.StrServ = ""
+            Assert.True(Common.ReadSqlServerConnXML())
+            Assert.Equal("SRV2", Common.ConnSQL.StrServ)
+            Assert.Null(msg)
+        Finally
+            Common.WriteIni("SelUserName", before)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub EncryptedFileComesBackByteForByte()
+        Dim file As String = Path.Combine(Path.GetTempPath(), "bytes.check.config")
+        Dim bytes() As Byte = Enumerable.Range(0, 256).Select(Function(i) CByte(i)).ToArray()
+        IO.File.WriteAllBytes(file, bytes)
+        Dim c As New Encrypto("Rijndael")
+        c.SourceFileName = file
+        c.EncryptFile("RTHVBxza")
+        Assert.NotEqual(bytes, IO.File.ReadAllBytes(file))
+        c.DecryptFile("RTHVBxza")
+        Assert.Equal(bytes, IO.File.ReadAllBytes(file))
+    End Sub
+
+    <Fact>
     Public Sub SystemConnectionReachesMissingHost()
         Common.g_VerID = "GL36_1" : Common.g_SoftNameID = "36"
         Dim f As New FrmsSysCnn

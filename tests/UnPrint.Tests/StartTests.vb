@@ -87,7 +87,8 @@ Public Class StartTests
         Assert.False(gMainform.Visible)
     End Sub
 
-    ' Job 2: Admin adds a user, the user changes his own password, the change is read back after a restart, Admin deletes the user.
+    ' Job 2: Admin adds a user, the user changes his own password, Admin resets it with Admin's own login password, the reset is read back
+    ' after a restart, Admin deletes the user.
     <Fact> Public Sub UserManagementSurvivesRestart()
         InUsers("Admin", Sub(f)
                              Press(f, "Add")
@@ -99,11 +100,17 @@ Public Class StartTests
                            f.txtPassWord.Text = "pw1" : f.txtPW.Text = "pw2" : f.txtRePW.Text = "pw2"
                            Press(f, "Save")
                        End Sub)
+        InUsers("Admin", Sub(f)
+                             f.lvUsers.FindItemWithText("bob").Selected = True
+                             Press(f, "SetPassword")
+                             f.txtPassWord.Text = "admin" : f.txtPW.Text = "pw3" : f.txtRePW.Text = "pw3"
+                             Press(f, "Save")
+                         End Sub)
         Restart()
         Dim results As New List(Of Boolean)
         Using f As New frmStart
             f.Readied = True
-            Assert.Contains("密码错误", Dialogs.Run(Sub() results.AddRange({Login(f, "bob", "pw1"), Login(f, "bob", "pw2")})).Single())
+            Assert.Contains("密码错误", Dialogs.Run(Sub() results.AddRange({Login(f, "bob", "pw2"), Login(f, "bob", "pw3")})).Single())
         End Using
         Assert.Equal("False,True", String.Join(",", results))
         InUsers("Admin", Sub(f)
