@@ -184,5 +184,6 @@ Partial Public Class frmBankJnl
 	
     Private Sub frmBankJnl_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
         PubModel.gMainform.ChangeMenuState((MenuState.MainFormActive))
+        RemoveHandler gMainform.MenuItems.Click, AddressOf Me.MenuItem_Click
 	End Sub
 End Class
