@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports UnPrint
 
-' Issue 9: each data-source job through the program's own code, up to the host this machine lacks.
+' Each data-source job through the program's own code, up to the host this machine lacks.
 Public Class DataSourceTests
     Implements IDisposable
 
@@ -21,7 +21,7 @@ Public Class DataSourceTests
         IniPath = savedIni
     End Sub
 
-    ' Job 1: the Access path dialog stores the folder under the key CallGetDataBaseFrm reads next.
+    ' The Access path dialog stores the folder under the key CallGetDataBaseFrm reads next.
     <Fact> Public Sub FPathHandsOnTheLedgerFolder()
         Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "j9ledger")).FullName
         File.WriteAllText(Path.Combine(folder, "ZT001.MDB"), "")
@@ -35,7 +35,7 @@ Public Class DataSourceTests
         Assert.Equal(folder, ReadIni(g_SIniKeyName))
     End Sub
 
-    ' Job 1: a SQL Server login typed in FrmSQLIni reaches SQL-DMO and ends in the program's message, the dialog still open.
+    ' A SQL Server login typed in FrmSQLIni reaches SQL-DMO and ends in the program's message, the dialog still open.
     <Fact> Public Sub SqlLoginEndsInProgramMessage()
         g_SoftNameID = "GL24_1" : g_SoftTag = 24
         Using f As New FrmSQLIni
@@ -50,7 +50,7 @@ Public Class DataSourceTests
         End Using
     End Sub
 
-    ' Jobs 1-2 (G1): an Oracle source goes on to the conversion, not to a SQL Server test login; the conversion stops at Jet and ends in the program's message.
+    ' An Oracle source goes on to the conversion, not to a SQL Server test login; the conversion stops at Jet and ends in the program's message.
     <Fact> Public Sub OracleGetDataSkipsSqlServerCheck()
         g_SoftNameID = "GL30_7" : g_SoftTag = 30 : gChangeZT.ChangeZTdb = "ORA1"
         Using f As New FrmSQLG
@@ -60,7 +60,7 @@ Public Class DataSourceTests
         End Using
     End Sub
 
-    ' Job 2: the package the conversion builds from the configured queries: source connection, pump tasks, cashier steps.
+    ' The package the conversion builds from the configured queries: source connection, pump tasks, cashier steps.
     <Fact> Public Sub ConversionBuildsPackageFromConfiguration()
         CheckSysFiles()
         Dim row As DataRow = dtSoftSql.Rows(0)
@@ -83,7 +83,7 @@ Public Class DataSourceTests
         Assert.Equal({"Ccn_Balance", "Ccn_Account", "Ccn_xj_yhrjz"}, oPackage.Steps.Select(Function(s) s.Name))
     End Sub
 
-    ' Job 3: FrmValPw hands on the backup password; stored as BackUpDataBase does, it opens as OpenBackUpData reads it.
+    ' FrmValPw hands on the backup password; stored as BackUpDataBase does, it opens as OpenBackUpData reads it.
     <Fact> Public Sub BackupPasswordRoundTrip()
         Using f As New FrmValPw
             f.Show()
@@ -100,7 +100,7 @@ Public Class DataSourceTests
         Assert.Equal(GLApp.OPw, New clsEncrypt(GLApp.PwEncryptKey).DecryptData(stored))
     End Sub
 
-    ' Job 3 (G2): closing the source from the System panel leaves its open-a-backup tile usable.
+    ' Closing the source from the System panel leaves its open-a-backup tile usable.
     <Fact> Public Sub PanelCloseKeepsOpenBackupTile()
         CheckSysFiles()
         Dim main As New frmMain

@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports AxNOTELib
 Imports NOTELib
 
-' Issue 11: print/preview through NotePrint, and the template designer's toolbar, as far as they go without their hosts.
+' Print/preview through NotePrint, and the template designer's toolbar, as far as they go without their hosts.
 Public Class PrintDesignTests
     Private Const NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
 

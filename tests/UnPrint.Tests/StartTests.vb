@@ -2,12 +2,12 @@ Imports System.IO
 Imports System.Reflection
 Imports UnPrint
 
-' Issue 7: the jobs from the program's start, each through the program's own code, on copies of the writable configuration.
+' The jobs from the program's start, each through the program's own code, on copies of the writable configuration.
 Public Class StartTests
     Implements IDisposable
 
     Private ReadOnly saved() As String = {FInfoPath, FConnPath, FSIniPath, IniPath}
-    Private ReadOnly work As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "t7start" & Guid.NewGuid().ToString("N"))).FullName
+    Private ReadOnly work As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "start" & Guid.NewGuid().ToString("N"))).FullName
 
     Public Sub New()
         FInfoPath = Copy(saved(0)) : FConnPath = Copy(saved(1)) : FSIniPath = Copy(saved(2)) : IniPath = Copy(saved(3))
@@ -54,7 +54,7 @@ Public Class StartTests
         End Using
     End Sub
 
-    ' Jobs 1 and 7: mdlMain.Main shows the login buttons (hover changes Cancel's picture), refuses a wrong password, logs Admin in, shows the menus built from the configuration, and
+    ' mdlMain.Main shows the login buttons (hover changes Cancel's picture), refuses a wrong password, logs Admin in, shows the menus built from the configuration, and
     ' ends on System > Exit as the menu shows it (under Mono a copy beside the maximized main panel).
     <Fact> Public Sub MainLogsInAndExits()
         Dim loginEnabled, buttonsShown As Boolean, dataSources As New List(Of String)
@@ -87,7 +87,7 @@ Public Class StartTests
         Assert.False(gMainform.Visible)
     End Sub
 
-    ' Job 2: Admin adds a user, the user changes his own password, Admin resets it with Admin's own login password, the reset is read back
+    ' Admin adds a user, the user changes his own password, Admin resets it with Admin's own login password, the reset is read back
     ' after a restart, Admin deletes the user.
     <Fact> Public Sub UserManagementSurvivesRestart()
         InUsers("Admin", Sub(f)
@@ -121,7 +121,7 @@ Public Class StartTests
         Assert.Empty(rsUs.Tables("Users").Select("FKeyName='bob'"))
     End Sub
 
-    ' Job 3: System > Log in again, as another user, closes the open source and shows the new user.
+    ' System > Log in again, as another user, closes the open source and shows the new user.
     <Fact> Public Sub ChangeUserLogsInAnotherUser()
         rsUs.Tables("Users").Rows.Add("bob", Encrypt("pw", UsPwdKeys))
         Using main As New frmMain
@@ -136,7 +136,7 @@ Public Class StartTests
         End Using
     End Sub
 
-    ' Job 4: clearing the connection information of a user other than Admin removes his rows and the keys ModSysAcc wrote
+    ' Clearing the connection information of a user other than Admin removes his rows and the keys ModSysAcc wrote
     ' for each of his sources (key = prefix & user & SoftNameID), and leaves Admin's.
     <Fact> Public Sub ClearConnInfoRemovesOwnRowsAndKeys()
         ConnSQL = New ConnSQLInfo With {.StrServ = "srv", .StrUser = "sa", .StrPassword = "", .StrDB = "db"}
@@ -159,7 +159,7 @@ Public Class StartTests
         Assert.True(ReadSqlServerConnXML() And ReadSqlServerConnInfo() And ReadSIniInfo())
     End Sub
 
-    ' Job 5: Help > About, the manual (help.chm is not shipped: the program's own message), Register (no licence: refused state).
+    ' Help > About, the manual (help.chm is not shipped: the program's own message), Register (no licence: refused state).
     <Fact> Public Sub HelpMenuShowsAboutManualAndLicenceState()
         Dim status As String = "", canRegister As Boolean
         Using main As New frmMain
@@ -180,7 +180,7 @@ Public Class StartTests
         Assert.True(canRegister)
     End Sub
 
-    ' Job 6: every panel of the main screen shows; the calculator tile ends quietly (no calculator here), each Internet tile
+    ' Every panel of the main screen shows; the calculator tile ends quietly (no calculator here), each Internet tile
     ' ends in the program's own connection message without opening anything.
     <Fact> Public Sub MainPanelsShowAndToolTilesEndInProgramHandling()
         Using main As New frmMain
