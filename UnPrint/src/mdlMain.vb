@@ -82,15 +82,15 @@ Module mdlMain
 
     Private Sub CheckSysFiles()
         Dim usersetds As New DataSet
-        Dim dbTempIní As New DataSet
-        Dim dbtableTpath As String, dbtempIniTpaht As String
+        Dim dbTempIni As New DataSet
+        Dim dbtableTpath As String, dbtempIniTpath As String
         Dim Decrypt1Keys As String, Decrypt2Keys As String
         Dim dtUsers As DataTable
         Dim pendingKeys As String = Nothing
 
         Try
             dbtableTpath = AppPath() & "UNSysVer.config"
-            dbtempIniTpaht = AppPath() & "UpDateTemp.config"
+            dbtempIniTpath = AppPath() & "UpDateTemp.config"
             Decrypt1Keys = "WefGvdoM"
             Decrypt2Keys = "UpTempK8"
             Crypt = New Encrypto("Rijndael")
@@ -98,7 +98,7 @@ Module mdlMain
             ' All eight files must exist. If any one is missing, control falls through to the
             ' missing-configuration message below.
             If System.IO.File.Exists(dbTFilePath) = False Or System.IO.File.Exists(dbSysTFilePath) = False Or System.IO.File.Exists(dbtableTpath) = False _
-                Or System.IO.File.Exists(FInfoPath) = False Or System.IO.File.Exists(IniPath) = False Or System.IO.File.Exists(dbtempIniTpaht) = False _
+                Or System.IO.File.Exists(FInfoPath) = False Or System.IO.File.Exists(IniPath) = False Or System.IO.File.Exists(dbtempIniTpath) = False _
                 Or System.IO.File.Exists(FConnPath) = False Or System.IO.File.Exists(FSIniPath) = False Then
             Else
                 Dim tdsIni As New DataSet
@@ -131,13 +131,13 @@ Module mdlMain
                     Else
                         Crypt.EncryptFile(InfoKeys)
                         pendingKeys = Nothing
-                        Crypt.SourceFileName = dbtempIniTpaht
+                        Crypt.SourceFileName = dbtempIniTpath
                         Crypt.DecryptFile(Decrypt2Keys)
                         pendingKeys = Decrypt2Keys
-                        dbTempIní.ReadXml(dbtempIniTpaht, XmlReadMode.ReadSchema)
-                        dtDBTemp = dbTempIní.Tables("DBTempIni")
-                        dtAcctInfo = dbTempIní.Tables("AccInfoSQL")
-                        dtUpDBSql = dbTempIní.Tables("UPDBSQL")
+                        dbTempIni.ReadXml(dbtempIniTpath, XmlReadMode.ReadSchema)
+                        dtDBTemp = dbTempIni.Tables("DBTempIni")
+                        dtAcctInfo = dbTempIni.Tables("AccInfoSQL")
+                        dtUpDBSql = dbTempIni.Tables("UPDBSQL")
                         If dtDBTemp.Rows.Count = 0 Or dtAcctInfo.Rows.Count = 0 Or dtUpDBSql.Rows.Count = 0 Then
                         Else
                             Crypt.EncryptFile(Decrypt2Keys)
@@ -166,7 +166,7 @@ Module mdlMain
                 End Try
             End If
             usersetds = Nothing
-            dbTempIní = Nothing
+            dbTempIni = Nothing
         End Try
     End Sub
 
