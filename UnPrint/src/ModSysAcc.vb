@@ -91,30 +91,8 @@ Module ModSysAcc
                         SqlCon.Close()
                     End If
                 End Try
-            Case DataBaseType.SysAccess
-                Dim OleCon As New OleDbConnection(GetConnectionString(DataBaseType.SysAccess))
-                Try
-                    OleCon.Open()
-                    Dim adpSelect As New OleDbDataAdapter(strSql, OleCon)
-                    adpSelect.Fill(dsReturn)
-                Finally
-                    If OleCon.State <> ConnectionState.Closed Then
-                        OleCon.Close()
-                    End If
-                End Try
-            Case DataBaseType.PwdAccess
-                Dim OleCon As New OleDbConnection(GetConnectionString(DataBaseType.PwdAccess))
-                Try
-                    OleCon.Open()
-                    Dim adpSelect As New OleDbDataAdapter(strSql, OleCon)
-                    adpSelect.Fill(dsReturn)
-                Finally
-                    If OleCon.State <> ConnectionState.Closed Then
-                        OleCon.Close()
-                    End If
-                End Try
-            Case DataBaseType.Access
-                Dim OleCon As New OleDbConnection(GetConnectionString(DataBaseType.Access))
+            Case DataBaseType.SysAccess, DataBaseType.PwdAccess, DataBaseType.Access
+                Dim OleCon As New OleDbConnection(GetConnectionString(dbType))
                 Try
                     OleCon.Open()
                     Dim adpSelect As New OleDbDataAdapter(strSql, OleCon)
