@@ -127,9 +127,8 @@ Partial Module ModDTS
                 End If
             End If
 
-            ' A failing step is logged and shown here, and the steps after it are skipped. The
-            ' function still goes on to clean up and returns True, so callers cannot tell a
-            ' partial copy from a full one.
+            ' A failing step is logged and shown here, the steps after it are skipped, and the
+            ' function returns False, as for a failure before the steps.
             Try
                 ' The progress maximum is taken after the copy call, so it includes any steps that
                 ' call added.
@@ -144,6 +143,8 @@ Partial Module ModDTS
                 WriteErrorLogs(ex.ToString)
                 ' oStep is declared outside the loop, so it still names the step that failed.
                 MsgShow(ex, "04001", If(oStep IsNot Nothing, oStep.Name, "") & " 任务失败。", "")
+                ClearDTSPackage()
+                Return False
             End Try
 
             GLApp.getConnection()
@@ -171,8 +172,8 @@ Partial Module ModDTS
             oPackage = New DTS.Package2Class  '声明objectDTS包
             If CreateMdbTabSteps() = False Then Return False '这个用来根据选择具体任务创建任务的前置步骤以及table任务的参数
             If mCallCopMdbBal() = False Then Return False
-            ' As in GetDataBase, a failed step stops the remaining steps but the function still
-            ' returns True.
+            ' As in GetDataBase, a failed step stops the remaining steps and the function returns
+            ' False.
             Try
                 Dim objProgress As DTSProgressInfo
                 objProgress = DTSProgressInfo.CreateInfo(0, oPackage.Steps.Count)
@@ -186,6 +187,8 @@ Partial Module ModDTS
             Catch ex As Exception
                 WriteErrorLogs(ex.ToString)
                 MsgShow(ex, "04001", If(oStep IsNot Nothing, oStep.Name, "") & " 任务失败。", "")
+                ClearDTSPackage()
+                Return False
             End Try
 
             '删除内存中的备份数据

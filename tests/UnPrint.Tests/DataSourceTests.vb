@@ -83,6 +83,16 @@ Public Class DataSourceTests
         Assert.Equal({"Ccn_Balance", "Ccn_Account", "Ccn_xj_yhrjz"}, oPackage.Steps.Select(Function(s) s.Name))
     End Sub
 
+    ' A copy step that fails (here every step: DTS is not here) makes the balance extraction report failure after its message.
+    <Fact> Public Sub FailedCopyStepIsReportedAsFailure()
+        CheckSysFiles()
+        _gdbPath = New strdbpath With {._mdbpath = Path.Combine(Path.GetTempPath(), "bak1.UPD")}
+        Dim ok As Boolean = True
+        Dim seen As List(Of String) = Dialogs.Run(Sub() ok = GetMdbBalance())
+        Assert.Contains("04001", seen.Single())
+        Assert.False(ok)
+    End Sub
+
     ' FrmValPw hands on the backup password; stored as BackUpDataBase does, it opens as OpenBackUpData reads it.
     <Fact> Public Sub BackupPasswordRoundTrip()
         Using f As New FrmValPw
