@@ -718,6 +718,7 @@ TheError:
                     .bCanUndo = IIf(nVar1 > 0, True, False)
                     .bCanRedo = IIf(nVar2 > 0, True, False)
                 End With
+                htNoteStates(CStr(Tab.SelectedTab.Tag)) = ActNoteState
                 With ABar.Tools
                     .Item("Undo").Enabled = ActNoteState.bCanUndo
                     .Item("Redo").Enabled = ActNoteState.bCanRedo
@@ -856,6 +857,7 @@ TheError:
             Me.ActNoteState.bProperty = (.nTotal >= 1)
             Me.ActNoteState.bFullHeight = (.nText + .nRect + .nLine >= 1)
         End With
+        htNoteStates(CStr(Tab.SelectedTab.Tag)) = ActNoteState
         UpdateCmdUI()
     End Sub
 
@@ -889,7 +891,8 @@ TheError:
                 Else
                     NoteInfo = htNDFs(Tab.SelectedTab.Tag)
                     ' A template created in this session was registered in the database on
-                    ' creation, so declining to save removes that registration.
+                    ' creation, so declining to save before its first save removes that
+                    ' registration.
                     If NoteInfo.bNewFile Then DeleteNoteInfo(NoteInfo.FileID) '删除信息
                 End If
                 ActiveNote.NoteName = "" '释放
@@ -949,6 +952,12 @@ TheError:
                 aNote.Dirty = Not aNote.SaveBinary(filename) '保存
                 If aNote.Dirty Then '出错
                     MessageBox.Show("保存模板文件失败。", "信息提示")
+                Else
+                    ' Once saved, the template's record is no longer removed when a later close
+                    ' declines to save.
+                    Dim savedInfo As NoteInfo = htNDFs(filename)
+                    savedInfo.bNewFile = False
+                    htNDFs(filename) = savedInfo
                 End If
             End If
             RaiseEvent SaveNDF(fileID) '通知
@@ -1002,10 +1011,12 @@ TheError:
                 ' under the new path, and the tab Tag is moved to that path too.
                 NoteInfo = htNDFs(OldFileName)
                 NoteInfo.FileID = fileid
+                NoteInfo.bNewFile = False
                 Tab.SelectedTab.Text = note.NoteName
                 Tab.SelectedTab.Tag = filename
                 htNDFs.Add(filename, NoteInfo)
                 htNDFs.Remove(OldFileName)
+                htNoteStates(filename) = ActNoteState
                 htNoteStates.Remove(OldFileName)
                 ' Keywords are reloaded because the chosen note type may differ from the old one.
                 Call AddKeys(note) '从库中获取并添加关键字信息

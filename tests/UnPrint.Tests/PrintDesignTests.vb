@@ -1,4 +1,4 @@
-Imports System.Reflection
+﻿Imports System.Reflection
 Imports AxNOTELib
 Imports NOTELib
 
@@ -48,5 +48,32 @@ Public Class PrintDesignTests
         click("PageSetup", "文件(F)")
         Assert.Equal(KN_ACTION.knActionPageSetup, note.Action)
         Assert.True(note.Dirty)
+    End Sub
+
+    ' What a template's selection allows (here: align, with two texts selected) comes back with its tab.
+    <Fact>
+    Public Sub TemplateTabKeepsItsCommandsAcrossTabSwitch()
+        CheckSysFiles()
+        Dim main As New frmMain
+        PubModel.gMainform = main
+        main.Show()
+        Dim d As New DesignForm With {.MdiParent = main}
+        d.Show()
+        For Each name As String In {"t1", "t2"}
+            IO.Directory.CreateDirectory(mdlDesign.NDFPath)
+            Dim n As New AxNote With {.NoteName = name}
+            n.SaveBinary(mdlDesign.NDFPath & name & ".ndf")
+            Dialogs.Run(Sub() d.DesignFile(name & ".ndf", 1)) ' its keywords and formats are read from the template database, which is absent
+        Next
+        d.Tab.SelectedIndex = 0
+        Dim first As AxNote = CType(d.Tab.TabPages(0).Controls(0), UNote).Note
+        GetType(AxNote).GetMethod("RaiseOnSelectChange", NP).Invoke(first, {first, New _DNoteEvents_SelectChangeEvent(2, 0, 0, 2, 0, 0)})
+        Assert.True(d.ABar.Tools("AlignLeft").Enabled)
+        d.Tab.SelectedIndex = 1
+        Assert.False(d.ABar.Tools("AlignLeft").Enabled)
+        d.Tab.SelectedIndex = 0
+        Assert.True(d.ABar.Tools("AlignLeft").Enabled)
+        Dialogs.Run(Sub() main.Close())
+        PubModel.gMainform = Nothing : PubModel.MainUI = Nothing
     End Sub
 End Class
