@@ -42,7 +42,8 @@ Public Class frmMAcctBal : Inherits frmCommon
     Private sumYTDDebitFor, sumYTDCreditFor As Double
 
     ''' <summary>
-    ''' Number of distinct year, period and account rows in dtBalPeriod, not just periods.
+    ''' Number of rows in dtBalPeriod: distinct year, period and account while RefreshLedger adds
+    ''' the subtotals, then distinct year and period, one per print record.
     ''' </summary>
     Private mPeriodCount As Integer '会计区间记录条数
     ''' <summary>
@@ -131,8 +132,9 @@ Public Class frmMAcctBal : Inherits frmCommon
             NotePrint1.Enabled = False
             AccBalldg.Enabled = False
             Me.Cursor = Cursors.WaitCursor
-            ' RefreshLedger runs on the worker thread and touches AccBalldg and the filter dialog.
-            ' With this check on, those accesses would throw InvalidOperationException.
+            ' RefreshLedger runs on the worker thread and reads the filter dialog, which would
+            ' throw with this check on. It sets the grid's rows and the print labels through
+            ' Invoke on this thread.
             Control.CheckForIllegalCrossThreadCalls = False
 
             thAcctBalLdg = New Thread(AddressOf TheadLoadRefreshLdg)
@@ -183,6 +185,7 @@ Public Class frmMAcctBal : Inherits frmCommon
 
     Private Sub MenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If gMainform.ISActiveChild(Me) = False Then Exit Sub
+        If thAcctBalLdg IsNot Nothing AndAlso thAcctBalLdg.IsAlive Then Exit Sub
         Dim mi As UMenuItem
         Dim xKey As String
 
@@ -228,8 +231,7 @@ Public Class frmMAcctBal : Inherits frmCommon
         g_DataV.mYear = VIsDBNulls(dtBalPeriod.Rows(RecordNo).Item("Fyear"), 1)
         g_DataV.mPeriod = VIsDBNulls(dtBalPeriod.Rows(RecordNo).Item("Period"), 1)
 
-        ' dtBalPeriod has one row per year, period and account, but this selects by year and
-        ' period only. Two accounts in the same period therefore return the same row set here.
+        ' dtBalPeriod has one row per year and period, so each record holds all its accounts.
         tDR = tAtBal.Select("FYear=" & g_DataV.mYear & " and Period='" & g_DataV.mPeriod & "'")
 
         If tDR Is Nothing Then Exit Sub
@@ -593,7 +595,7 @@ Public Class frmMAcctBal : Inherits frmCommon
                 Dim sdate1 As String
                 sdate1 = "会计期间：" & iStartYear & "年第" & iStartPeriod & "期"
                 strCy = "币别：" & Trim(AcctBalFltTemp.cbCury.Text)
-                NotePrint1.MSG2 = strCy
+                Me.Invoke(New MethodInvoker(Sub() NotePrint1.MSG2 = strCy))
                 ' The period bounds are strings from the filter, compared as text. With the same
                 ' year and periods 1 and 3, the label ends "第1期-3期".
                 If iStartYear = iEndYear And iStartPeriod = iEndPeriod Then
@@ -603,7 +605,7 @@ Public Class frmMAcctBal : Inherits frmCommon
                 Else
                     Me.strYearPeriod = sdate1 & "-" & iEndYear & "年第" & iEndPeriod & "期"
                 End If
-                NotePrint1.MSG1 = strYearPeriod
+                Me.Invoke(New MethodInvoker(Sub() NotePrint1.MSG1 = strYearPeriod))
                 StrSql = "SELECT * FROM V_MAcctBalALL"
                 ' Start is the first day of the start period. End is the last day of the end
                 ' period via DaysInMonth, so periods are treated as months 1 to 12; any other
@@ -632,7 +634,7 @@ Public Class frmMAcctBal : Inherits frmCommon
             StrSql = StrSql & StrSqlW
             AcctCounts = 0
             ' Header-only row count before querying, so any early exit leaves an empty grid.
-            AccBalldg.Face.Rows = 2
+            Me.Invoke(New MethodInvoker(Sub() AccBalldg.Face.Rows = 2))
             DTLdgData = SelectRecord(StrSql).Tables(0)
 
             If DTLdgData Is Nothing Then Exit Sub
@@ -700,6 +702,9 @@ Public Class frmMAcctBal : Inherits frmCommon
                     Exit Sub
                 End If
             Next
+            ' A print record is one period; its accounts print together once.
+            dtBalPeriod = dtBalPeriod.DefaultView.ToTable(True, "Fyear", "Period")
+            mPeriodCount = dtBalPeriod.Rows.Count
             ' A row is dropped when all eight of its amounts are zero. Subtotal rows are filtered
             ' the same way.
             tAtBal = SelectRecord("select * from AcctBalALLTemp  where (begdebal<>0 or begcrbal<>0 or debal<>0 or crbal<>0 or ytddebal<>0 or ytdcrbal<>0 or enddebal<>0 or endcrbal<>0) order by uid,fyear,period,accountid").Tables(0)
@@ -707,7 +712,7 @@ Public Class frmMAcctBal : Inherits frmCommon
             If Not tAtBal Is Nothing Then
                 AcctCounts = tAtBal.Rows.Count
                 If AcctCounts = 0 Then Exit Sub
-                AccBalldg.Face.Rows = AcctCounts + 2
+                Me.Invoke(New MethodInvoker(Sub() AccBalldg.Face.Rows = AcctCounts + 2))
             End If
         Catch err As Exception
             WriteErrorLogs(err.ToString())
