@@ -430,6 +430,8 @@ Public Class frmItemGen
             SetMsgString("")
             IGenNotePrint.Enabled = True
             ItemGenLdg.Enabled = True
+            ' Rows asked while the worker ran were left empty; they are asked again now.
+            ItemGenLdg.Face.ForceRefresh()
 
         Catch ex As Exception
 
@@ -461,6 +463,7 @@ Public Class frmItemGen
     '菜单栏
     Private Sub MenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If Not gMainform.ISActiveChild(Me) Then Return
+        If thItemGenLdg IsNot Nothing AndAlso thItemGenLdg.IsAlive Then Return
         Dim m As UMenuItem = DirectCast(sender, UMenuItem)
         Try
             Select Case m.Name
@@ -639,6 +642,8 @@ Public Class frmItemGen
     Private Sub ItemGenLdg_FilelRow(ByVal sender As Object, ByVal e As AxLEDGER50Lib._DLedger50Events_FillRowEvent) Handles ItemGenLdg.FillRow
         Dim lLoop As Long
         Try
+            ' The worker is still filling tItemGen, tFind and IGenCounts.
+            If thItemGenLdg IsNot Nothing AndAlso thItemGenLdg.IsAlive Then Return
             If e.lRow = 1 Then
                 If iCyMode = glTypeAllCyMoreCol Then
                     Return
@@ -812,7 +817,7 @@ Public Class frmItemGen
                 BeginPeriod = CType(.NumUpDoPeriod1.Value, String)
                 EndPeriod = CType(.NumUpDoPeriod2.Value, String)
                 strCy = "币别：" & Trim(.cbCury.Text)
-                IGenNotePrint.MSG2 = strCy
+                Me.Invoke(New MethodInvoker(Sub() IGenNotePrint.MSG2 = strCy))
                 strYearPeriod1 = "会计期间：" & BeginYear & "年第" & BeginPeriod & "期"
                 If BeginYear = EndYear And BeginPeriod = EndPeriod Then
                     strYearPeriod = strYearPeriod1
@@ -821,7 +826,7 @@ Public Class frmItemGen
                 Else
                     strYearPeriod = strYearPeriod1 & "-" & EndYear & "年第" & EndPeriod & "期"
                 End If
-                IGenNotePrint.MSG1 = strYearPeriod
+                Me.Invoke(New MethodInvoker(Sub() IGenNotePrint.MSG1 = strYearPeriod))
                 mItemClsName = .cbItemClass.Text ' 项目类型名称
                 strSQL = "Select * from V_Balance"
                 strFilter = " where format(FStartDate,'YYYY-MM-dd')>='" & Strings.Format(CDate(BeginYear & "-" & BeginPeriod & "-01"), "yyyy-MM-dd") & "' and " & _
@@ -889,7 +894,7 @@ Public Class frmItemGen
             strSQL = strSQL & strFilter
 
             IGenCounts = 0
-            ItemGenLdg.Face.Rows = 2
+            Me.Invoke(New MethodInvoker(Sub() ItemGenLdg.Face.Rows = 2))
             '清空ItemsLeven1Temp表
             If Not ExecuteAccess("delete from ItemsLeven1Temp", True) Then Return
             '清空ItemGLBalTemp表
@@ -956,7 +961,7 @@ Public Class frmItemGen
             If tItemGen Is Nothing Then Return
             IGenCounts = tItemGen.Rows.Count
             If IGenCounts = 0 Then Return '没有数据
-            ItemGenLdg.Face.Rows = IGenCounts + 2
+            Me.Invoke(New MethodInvoker(Sub() ItemGenLdg.Face.Rows = IGenCounts + 2))
             ReDim tFind(IGenCounts + 1)
             If Not ExecuteAccess("delete from ItemsLeven1Temp2", True) Then Return
             ExecuteAccess("insert into ItemsLeven1Temp2 (accountid,clsid,detailnumber,currencyid,base,fyear,period) " & _
