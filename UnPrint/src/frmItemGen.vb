@@ -33,7 +33,6 @@ Public Class frmItemGen
 
     '工具栏设置
     Private Sub LdgGenFilter()
-        If thItemGenLdg IsNot Nothing AndAlso thItemGenLdg.IsAlive Then Exit Sub
         If Not ItemGlFltTemp.ShowDialog() = DialogResult.OK Then Return
         LoadRefreshItemGenLdg()
         ItemGenLdg.Sel.Row = 3

@@ -64,7 +64,6 @@ Public Class frmMAcctBal : Inherits frmCommon
 
     Private Sub AccountBalFilter()
 
-        If thAcctBalLdg IsNot Nothing AndAlso thAcctBalLdg.IsAlive Then Exit Sub
         ' Cancelling the filter keeps the current data.
         If AcctBalFltTemp.ShowDialog <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
@@ -142,7 +141,8 @@ Public Class frmMAcctBal : Inherits frmCommon
 
             ' The wait makes this method synchronous for its caller, so SetLdgFormat runs only
             ' after the data is loaded. DoEvents keeps the window painting. The disabled controls
-            ' cannot re-enter through their own clicks meanwhile.
+            ' cannot re-enter through their own clicks meanwhile, and MenuItem_Click ignores the
+            ' main menu until the worker ends.
             Do While thAcctBalLdg.ThreadState <> ThreadState.Stopped
                 SetMsgString("正在生成,请稍候...")
                 Application.DoEvents()
